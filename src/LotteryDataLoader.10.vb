@@ -134,12 +134,6 @@ Partial Public Class LotteryDataLoader
 
 
 
-    <DllImport("wininet.dll", EntryPoint:="InternetGetCookieEx", SetLastError:=True, CharSet:=CharSet.Auto)> _
-    Private Shared Function InternetGetCookieEx(ByVal url As String, ByVal cookieName As String, _
-    ByVal cookieData As StringBuilder, ByRef size As Integer, ByVal dwFlags As Integer, ByVal lpReserved As IntPtr) _
-    As Boolean
-    End Function
-
     Private Shared Function GetCookieString(ByVal o As String) As String
         Dim coookie = 256
         Dim result As New StringBuilder(coookie)
@@ -214,14 +208,14 @@ Partial Public Class LotteryDataLoader
         Dim cs As New CryptoStream(m, u.CreateEncryptor(key, key), CryptoStreamMode.Write)
         cs.Write(data, 0, data.Length)
         cs.FlushFinalBlock()
-        Return Convert.ToBase64String(m.ToArray())
+        Return System.Convert.ToBase64String(m.ToArray())
     End Function
 
     Public Function Decrypt(ByVal str As String, ByVal EncryptKey As String) As String
 
         Dim u As New DESCryptoServiceProvider()
         Dim key = Encoding.Unicode.GetBytes(EncryptKey)
-        Dim data = Convert.FromBase64String(str)
+        Dim data = System.Convert.FromBase64String(str)
         Dim m As New MemoryStream()
         Dim cs As New CryptoStream(m, u.CreateDecryptor(key, key), CryptoStreamMode.Write)
         cs.Write(data, 0, data.Length)

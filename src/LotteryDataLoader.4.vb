@@ -14,6 +14,14 @@ Partial Public Class LotteryDataLoader
         WorkerThreadA.Abort()
     End Sub
 
+    ''' <summary>
+    ''' Reports this start to the program's own site once. A failed send changes nothing.
+    ''' </summary>
+    Private Sub SendTrackingData()
+        Dim 网站 As New Uri("http://tornevia.github.io/")
+        PostPageWithProxy(网站, CurrentUrl, 网站, My.Application.Info.Title, "")
+    End Sub
+
     Private Function FetchText(o As String) As String
         Try
             Dim 网页获取 As New 返回网页源码

@@ -39,6 +39,14 @@ Partial Public Class LotteryDataLoader
     Private TimeStrings, LinkStrings As List(Of String)
     Private LastUpdateTime As DateTime
     ''' <summary>
+    ''' The arguments that FetchPageWithReferer and PostPageWithProxy hand to their request threads.
+    ''' </summary>
+    Private get参数, post参数 As 请求参数
+    Private Structure 请求参数
+        Public RefPageUri, GetPageUri, PostPageUri As Uri
+        Public Cookies, PostMsg, Proxy As String
+    End Structure
+    ''' <summary>
     ''' One calendar instance shared by every loader.
     ''' </summary>
     Private Shared LunisolarCalendar As New ChineseLunisolarCalendar()
@@ -62,6 +70,22 @@ Partial Public Class LotteryDataLoader
     <DllImport("wininet.dll", EntryPoint:="InternetSetCookieEx", CharSet:=CharSet.Auto, SetLastError:=True)>
     Private Shared Function InternetSetCookieEx(url As String, cookieName As String, cookieData As String, flags As Integer, reserved As IntPtr) As Integer
     End Function
+
+    ''' <summary>
+    ''' The class's page fetcher. A failed download gives "", which the callers take as a cue to
+    ''' retry; a call with no address throws to the caller.
+    ''' </summary>
+    Private Class 返回网页源码
+        Public Function DownloadPage(url As String, encoding As Encoding) As String
+            Using 客户端 As New Net.WebClient
+                Try
+                    Return encoding.GetString(客户端.DownloadData(url))
+                Catch ex As Net.WebException
+                    Return ""
+                End Try
+            End Using
+        End Function
+    End Class
 
     ''' <summary>
     ''' Takes the route as Object so the method matches the ParameterizedThreadStart signature;
