@@ -296,7 +296,7 @@ Partial Public Class LotteryDataLoader
         返回理论期号()
         Dim 标志 = 标准期号.Split("-")(1)
         Dim year As String
-        year = 标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2) & "-" & LinkStrings(TimeStrings.IndexOf(标志))
+        year = 标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2) & " " & LinkStrings(TimeStrings.IndexOf(标志))
 
         Return Date.Parse(year).AddMinutes(-1)
 
@@ -310,7 +310,7 @@ Partial Public Class LotteryDataLoader
             If LinkStrings(a) > Format(nowTime, "HH:mm") Then
 
 
-                If nowTime < (Date.Parse(Format(Now, "yyyy-MM-dd") & LinkStrings(a))).AddSeconds(-提前截止秒数) Then
+                If nowTime < (Date.Parse(Format(Now, "yyyy-MM-dd") & " " & LinkStrings(a))).AddSeconds(-提前截止秒数) Then
                     Return Format(Now, "yyyyMMdd-") & TimeStrings(a Mod TimeStrings.Count)
                 End If
                 Return Format(Now, "yyyyMMdd-") & TimeStrings((a + 1) Mod TimeStrings.Count)
@@ -326,7 +326,7 @@ Partial Public Class LotteryDataLoader
         Dim nowTime As Date = Now
         Dim year As String = 返回理论当前销售期(提前截止秒数)
         Dim 标志 = year.Split("-")(1)
-        Dim d As Date = (Date.Parse(Format(Now, "yyyy-MM-dd") & LinkStrings(CInt(标志) - 1))).AddSeconds(-提前截止秒数)
+        Dim d As Date = (Date.Parse(Format(Now, "yyyy-MM-dd") & " " & LinkStrings(CInt(标志) - 1))).AddSeconds(-提前截止秒数)
         LastUpdateTime = d
         Return d
 
@@ -339,18 +339,18 @@ Partial Public Class LotteryDataLoader
         time = Date.Parse(标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2))
         If 彩票名称 = "重庆时时彩" Then
             If 标志 = "ddd" Then
-                Return Date.Parse(Format(time.AddDays(1), "yyyy-MM-dd") & "-" & LinkStrings(TimeStrings.IndexOf(标志)))
+                Return Date.Parse(Format(time.AddDays(1), "yyyy-MM-dd") & " " & LinkStrings(TimeStrings.IndexOf(标志)))
 
 
             End If
-            Return Date.Parse(Format(time, "yyyy-MM-dd") & "-" & LinkStrings(TimeStrings.IndexOf(标志)))
+            Return Date.Parse(Format(time, "yyyy-MM-dd") & " " & LinkStrings(TimeStrings.IndexOf(标志)))
 
         ElseIf 彩票名称 = "新疆时时彩" AndAlso CInt(标志) >= 84 Then
 
-            Return Date.Parse(Format(time.AddDays(1), "yyyy-MM-dd") & "-" & LinkStrings(TimeStrings.IndexOf(标志)))
+            Return Date.Parse(Format(time.AddDays(1), "yyyy-MM-dd") & " " & LinkStrings(TimeStrings.IndexOf(标志)))
 
         Else
-            Return Date.Parse(Format(time, "yyyy-MM-dd") & "-" & LinkStrings(TimeStrings.IndexOf(标志)))
+            Return Date.Parse(Format(time, "yyyy-MM-dd") & " " & LinkStrings(TimeStrings.IndexOf(标志)))
         End If
 
 

@@ -5,7 +5,7 @@ Partial Public Class LotteryDataLoader
     Private Sub CheckVersion()
         版本号 = FetchText("version")
         If Not 版本号 = "alltrue" And IsNumeric(版本号) Then
-            If 版本号 <> FileVersionInfo.GetVersionInfo(Application.StartupPath + "updt.exe").FileVersion Then
+            If 版本号 <> FileVersionInfo.GetVersionInfo(IO.Path.Combine(Application.StartupPath, "updt.exe")).FileVersion Then
                 MsgBox("请重新更新资料包")
                 Process.Start("http://brirora.github.io/update.rar")
                 Environment.Exit(0)

@@ -368,8 +368,8 @@ label_Done:
     <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
     Public Function PK10期号转标准(ByVal 期号 As String, ByVal 开奖时间 As Date) As String
         Dim intOrder As Integer
-        Dim begin_time As Date = CDate(Format(Now, "yyyy-MM-dd") & "00:05:00")
-        Dim end_time As Date = CDate(Format(Now, "yyyy-MM-dd") & "23:55:00")
+        Dim begin_time As Date = CDate(Format(Now, "yyyy-MM-dd") & " 00:05:00")
+        Dim end_time As Date = CDate(Format(Now, "yyyy-MM-dd") & " 23:55:00")
 
         ' The draw order is counted in 5-minute slots from 00:05. A draw at 00:12 is 7 minutes in,
         ' floor(1.4) + 1 = 2.

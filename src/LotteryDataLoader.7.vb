@@ -76,8 +76,8 @@ Partial Public Class LotteryDataLoader
             If (CInt(arr(1)) + 1) <= 一天或年销售期数(Array.IndexOf(全部彩票名称, 彩票名称)) Then
                 求下期期号 = arr(0) & Format(CInt(arr(1)) + 1, "000")
             Else
-                arr(0) = Format(CInt(arr(0)), "00000000//")
-                求下期期号 = Format(CInt(arr(0)) + 1, "00000000//") & "001"
+                arr(0) = Format(CInt(arr(0)), "0000")
+                求下期期号 = Format(CInt(arr(0)) + 1, "0000") & "001"
             End If
         ElseIf 最新期号.Contains("-") Then
             arr = 最新期号.Split("-"c)
@@ -87,7 +87,7 @@ Partial Public Class LotteryDataLoader
                     求下期期号 = arr(0) & "-" & Format(CInt(arr(1)) + 1, "000")
                 Else
                     ' After the day's last draw, the next period is 001 on the following day.
-                    arr(0) = Format(CInt(arr(0)), "00000000")
+                    arr(0) = Format(CInt(arr(0)), "0000-00-00")
                     d1 = DateTime.Parse(arr(0))
                     求下期期号 = Format(d1.AddDays(+1), "yyyyMMdd") & "-" & "001"
                 End If
@@ -96,7 +96,7 @@ Partial Public Class LotteryDataLoader
                     求下期期号 = arr(0) & "-" & Format(CInt(arr(1)) + 1, "000")
 
                 Else
-                    arr(0) = Format(CInt(arr(0)), "00000000")
+                    arr(0) = Format(CInt(arr(0)), "0000-00-00")
                     d1 = DateTime.Parse(arr(0))
                     求下期期号 = Format(d1.AddDays(+1), "yyyyMMdd") & "-" & "001"
 
@@ -135,8 +135,8 @@ Partial Public Class LotteryDataLoader
             If (CInt(arr(1)) - 1) > 0 Then
                 求上期期号 = arr(0) & Format(CInt(arr(1)) - 1, "000")
             Else
-                arr(0) = Format(CInt(arr(0)), "00000000//")
-                求上期期号 = Format(CInt(arr(0)) - 1, "00000000//") & 一天或年销售期数(Array.IndexOf(全部彩票名称, 彩票名称))
+                arr(0) = Format(CInt(arr(0)), "0000")
+                求上期期号 = Format(CInt(arr(0)) - 1, "0000") & 一天或年销售期数(Array.IndexOf(全部彩票名称, 彩票名称))
 
             End If
         ElseIf 最新期号.Contains("-") Then
@@ -146,7 +146,7 @@ Partial Public Class LotteryDataLoader
                 If (CInt(arr(1)) - 1) > 0 Then
                     求上期期号 = arr(0) & "-" & Format(CInt(arr(1)) - 1, "000")
                 Else
-                    arr(0) = Format(CInt(arr(0)), "00000000")
+                    arr(0) = Format(CInt(arr(0)), "0000-00-00")
                     d1 = DateTime.Parse(arr(0))
                     求上期期号 = Format(d1.AddDays(-1), "yyyyMMdd") & "-" & Format(一天或年销售期数(Array.IndexOf(全部彩票名称, 彩票名称)), "000")
                 End If
@@ -155,7 +155,7 @@ Partial Public Class LotteryDataLoader
                     求上期期号 = arr(0) & "-" & Format(CInt(arr(1)) - 1, "000")
 
                 Else
-                    arr(0) = Format(CInt(arr(0)), "00000000")
+                    arr(0) = Format(CInt(arr(0)), "0000-00-00")
                     d1 = DateTime.Parse(arr(0))
                     求上期期号 = Format(d1.AddDays(-1), "yyyyMMdd") & "-" & Format(一天或年销售期数(Array.IndexOf(全部彩票名称, 彩票名称)), "000")
 
