@@ -246,13 +246,13 @@ Partial Public Class LotteryDataLoader
                 LinkStrings.Add(Format(time, "HH:mm"))
                 time = time.AddMinutes(5)
             Next
-            time = Date.Parse("00:20")
+            time = Date.Parse("10:00")
             For i = 24 To 96
                 TimeStrings.Add(Format(i, "000"))
                 LinkStrings.Add(Format(time, "HH:mm"))
                 time = time.AddMinutes(10)
             Next
-            time = Date.Parse("23:50")
+            time = Date.Parse("22:05")
             For i = 97 To 120
                 TimeStrings.Add(Format(i, "000"))
                 LinkStrings.Add(Format(time, "HH:mm"))
@@ -338,7 +338,7 @@ Partial Public Class LotteryDataLoader
         Dim 标志 = 标准期号.Split("-")(1)
         time = Date.Parse(标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2))
         If 彩票名称 = "重庆时时彩" Then
-            If 标志 = "ddd" Then
+            If 标志 = "120" Then
                 Return Date.Parse(Format(time.AddDays(1), "yyyy-MM-dd") & " " & LinkStrings(TimeStrings.IndexOf(标志)))
 
 

@@ -148,7 +148,7 @@ Partial Public Class LotteryDataLoader
         n.线路 = ErrorCodes(CInt(o))
         Try
             计时器.Restart()
-            记录q = n.手动下载数据("加拿大28", 1, 0)
+            记录q = n.手动下载数据("最新期数", 1, 0)
             计时器.[Stop]()
             If 记录q.Count > 0 Then
                 ErrorMessages(CInt(o)) = 记录q(记录q.Count - 1)(0)

@@ -352,11 +352,13 @@ Partial Public Class LotteryDataLoader
                 url2 = New Uri(StringTable.GfVYcw6Lte(5532))
                 Dim 返回网页内容 As New 返回网页源码
                 rjsp = 返回网页内容.DownloadPage(url2.ToString, System.Text.Encoding.UTF8)
-                ' This empty check neither counts a failure nor looks at the retry limit.
-                ' Continue Do reruns the whole branch, first page included, until a page
-                ' arrives or stopxc is True.
+                ' An empty page counts a failure like the first one. Continue Do reruns the
+                ' whole branch, first page included, while the counter is at most 1.
                 If rjsp = "" And stopxc = False Then
-                    Continue Do
+                    失败次数 = 失败次数 + 1
+                    If 失败次数 <= 1 Then
+                        Continue Do
+                    End If
                 End If
                 Try
                     ' Uses the fourth piece (index 3) after 5582. Fewer than three markers
@@ -427,10 +429,13 @@ Partial Public Class LotteryDataLoader
                             url1 = New Uri(StringTable.GfVYcw6Lte(5624) & ScheduleTableA09(j) & StringTable.GfVYcw6Lte(5782) & Format(Now, StringTable.GfVYcw6Lte(5798)))
 
                             html1 = FetchPageWithReferer(url1, CurrentUrl, url1)
-                            ' An empty page restarts the inner loop without counting a
-                            ' failure. It repeats until text arrives or stopxc is True.
+                            ' An empty page counts a failure and restarts the inner loop
+                            ' while the counter is at most 1.
                             If html1 = "" And stopxc = False Then
-                                Continue Do
+                                失败次数 = 失败次数 + 1
+                                If 失败次数 <= 1 Then
+                                    Continue Do
+                                End If
                             End If
                             lst = Split(html1, StringTable.GfVYcw6Lte(5822)).ToList
                             ' The piece before the first 5822 marker does not hold a row.
@@ -560,14 +565,14 @@ Partial Public Class LotteryDataLoader
                         Array.Reverse(数组3)
                     Catch
                         ' Any parse error is counted, and the whole branch reruns once through
-                        ' the outer loop. After that, 数组3 is returned as it stands.
+                        ' the outer loop. After that, an empty array is returned.
                         If stopxc = False Then
                             失败次数 = 失败次数 + 1
                             If 失败次数 <= 1 Then
                                 Continue Do
                             End If
                         End If
-
+                        数组3 = New String()() {}
                     End Try
 
 
@@ -619,25 +624,30 @@ Partial Public Class LotteryDataLoader
                     ' used here as parts 0, 1 and 2.
                     url2 = New Uri(StringTable.GfVYcw6Lte(6170) & 数组1(0) & StringTable.GfVYcw6Lte(6282) & 数组1(1) & StringTable.GfVYcw6Lte(6306) & 数组1(2))
                     html2 = FetchPageWithReferer(url1, CurrentUrl, url2)
-                    ' As with the second page of 线路 4, this check does not count failures. It
-                    ' repeats until a page arrives or stopxc is True.
+                    ' As with the second page of 线路 4, an empty page counts a failure.
                     If html2 = "" And stopxc = False Then
-                        Continue Do
+                        失败次数 = 失败次数 + 1
+                        If 失败次数 <= 1 Then
+                            Continue Do
+                        End If
                     End If
-                    ' These cuts run outside the Try. A page without the markers therefore
-                    ' throws to the caller instead of returning an empty array. What remains
-                    ' is a link, taken between the 6386 marker and the next 346.
-                    html2 = Split(html2, StringTable.GfVYcw6Lte(6326))(1)
-                    html2 = Split(html2, StringTable.GfVYcw6Lte(6364))(0)
-                    html2 = Split(html2, StringTable.GfVYcw6Lte(6386))(1)
-                    html2 = Split(html2, StringTable.GfVYcw6Lte(346))(0)
-
-                    ' Fetches the linked page, building url2 from html2 at the top of each
-                    ' pass. With the counter entering at 0 this makes at most two attempts (0
-                    ' to 1 repeats, 1 to 2 stops). A True stopxc or a non-empty page ends the
-                    ' loop at once.
-                    Do
+                    ' A page without the markers returns an empty array, as a parse error
+                    ' does below. What remains is a link, taken between the 6386 marker and
+                    ' the next 346.
+                    Try
+                        html2 = Split(html2, StringTable.GfVYcw6Lte(6326))(1)
+                        html2 = Split(html2, StringTable.GfVYcw6Lte(6364))(0)
+                        html2 = Split(html2, StringTable.GfVYcw6Lte(6386))(1)
+                        html2 = Split(html2, StringTable.GfVYcw6Lte(346))(0)
                         url2 = New Uri(html2)
+                    Catch ex As Exception
+                        Return New String()() {}
+                    End Try
+
+                    ' Fetches the linked page at url2, built once from the link above. With the
+                    ' counter entering at 0 this makes at most two attempts (0 to 1 repeats, 1
+                    ' to 2 stops). A True stopxc or a non-empty page ends the loop at once.
+                    Do
                         html2 = FetchPageWithReferer(url1, CurrentUrl, url2)
 
                         If html2 <> "" Or stopxc = True Then
@@ -650,9 +660,10 @@ Partial Public Class LotteryDataLoader
                     url2 = New Uri(StringTable.GfVYcw6Lte(6400) & 衍生 & StringTable.GfVYcw6Lte(6498))
                     html2 = FetchPageWithReferer(url1, CurrentUrl, url2)
                     If html2 = "" And stopxc = False Then
-
-                        Continue Do
-
+                        失败次数 = 失败次数 + 1
+                        If 失败次数 <= 1 Then
+                            Continue Do
+                        End If
                     End If
                 End If
                 Try

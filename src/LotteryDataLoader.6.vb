@@ -26,10 +26,10 @@ Partial Public Class LotteryDataLoader
         If 彩票名称 = "深证A股" Then GoTo label_01
         If 彩票名称 = "道琼斯" Then GoTo label_01
         If 最新期号 = "" Then
-            最新期号 = Format(Now.AddDays(-20), "yyyy-MM-dd") & "-001"
+            最新期号 = Format(Now.AddDays(-20), "yyyyMMdd") & "-001"
         End If
         If 自动模式 = True Then
-            If 最新期号.Split("-")(0) < Format(Now.AddDays(-20), "yyyy-MM-dd") Then
+            If 最新期号.Split("-")(0) < Format(Now.AddDays(-20), "yyyyMMdd") Then
                 MsgBox("最后期号超过今天的20天,使用自动模式,数据量太大")
                 Return lst_Data
             End If
@@ -86,6 +86,7 @@ label_10:
 
                 Else
                     失败次数 = 0
+                    If stopxc Then intExitLoop = 1
                     For i = arrData_Temp.Length - 1 To 0 Step -1
 
                         ' Pages are read from the last row to the first, so lst_Data fills
@@ -121,9 +122,9 @@ label_10:
                 农历 = 返回农历(Now.AddDays(1 - for_I))
                 If 非官方彩票.Contains(彩票名称) = False Then
 
-                    If (农历.Contains("周六") AndAlso 农历.Contains("第") AndAlso Array.IndexOf(SpecialDates, Split(农历, "第")(1)) <= 5) OrElse (农历.Contains("休市") AndAlso Split(农历, "休市")(1) = "周六") Then
+                    If (农历.Contains("周六") AndAlso 农历.Contains("第") AndAlso Array.IndexOf(SpecialDates, Split(农历, "第")(1), 0, 6) <> -1) OrElse (农历.Contains("休市") AndAlso Split(农历, "休市")(1) = "周六") Then
 
-                        If 农历.Contains("周六") AndAlso 农历.Contains("第") AndAlso Array.IndexOf(SpecialDates, Split(农历, "第")(1)) <= 5 Then
+                        If 农历.Contains("周六") AndAlso 农历.Contains("第") AndAlso Array.IndexOf(SpecialDates, Split(农历, "第")(1), 0, 6) <> -1 Then
                             ' The number of pages skipped is the position in SpecialDates plus
                             ' one. Position 2 skips 3 pages.
                             int_Line_Order = Array.IndexOf(SpecialDates, Split(农历, "第")(1)) + 1
@@ -194,6 +195,7 @@ label_10:
                     End If
                 Else
                     失败次数 = 0
+                    If stopxc Then intExitLoop = 1
                 End If
 label_20:
                 For i = arrData_Temp.Length - 1 To 0 Step -1
@@ -303,12 +305,12 @@ label_20:
         End If
 
         If 方式 = "最新天数" Then
-            lstTemp = 获取缺少数据(Format(Now.AddDays(-天数), "yyyy-MM-dd") & "-001", 0, False) : lst_Data.Clear()
+            lstTemp = 获取缺少数据(Format(Now.AddDays(-天数), "yyyyMMdd") & "-001", 0, False) : lst_Data.Clear()
         ElseIf 方式 = "最新期数" Then
             lstTemp = 获取缺少数据("", 期数, False) : lst_Data.Clear()
         Else
             ' Any other mode fetches the last 10 days.
-            lstTemp = 获取缺少数据(Format(Now.AddDays(-10), "yyyy-MM-dd") & "-001", 0, False) : lst_Data.Clear()
+            lstTemp = 获取缺少数据(Format(Now.AddDays(-10), "yyyyMMdd") & "-001", 0, False) : lst_Data.Clear()
         End If
 
 label_End:
@@ -368,8 +370,8 @@ label_Done:
     <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
     Public Function PK10期号转标准(ByVal 期号 As String, ByVal 开奖时间 As Date) As String
         Dim intOrder As Integer
-        Dim begin_time As Date = CDate(Format(Now, "yyyy-MM-dd") & " 00:05:00")
-        Dim end_time As Date = CDate(Format(Now, "yyyy-MM-dd") & " 23:55:00")
+        Dim begin_time As Date = CDate(Format(开奖时间, "yyyy-MM-dd") & " 00:05:00")
+        Dim end_time As Date = CDate(Format(开奖时间, "yyyy-MM-dd") & " 23:55:00")
 
         ' The draw order is counted in 5-minute slots from 00:05. A draw at 00:12 is 7 minutes in,
         ' floor(1.4) + 1 = 2.

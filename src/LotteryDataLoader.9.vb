@@ -177,7 +177,7 @@ Partial Public Class LotteryDataLoader
 1:                  respHtml = 返回网页源码1(url.ToString & "all_" & nowdate.Year & "_1.html")
                 Loop Until (respHtml <> "") Or stopxc OrElse 失败次数 > 1 ' 如果没有获得网页源码，再次重新获得。
                 DataList = Split(respHtml, "<option").ToList
-                For index As Integer = 0 To DataList.Count - 1
+                For index As Integer = 1 To DataList.Count - 1
                     AddStr = DataList(index)
                     datSplit(2) = Split(Split(AddStr, "nowvalue=""")(1), """")(0)
                     datSplit(0) = Split(Split(AddStr, ">")(1), "<")(0)
@@ -226,10 +226,11 @@ Partial Public Class LotteryDataLoader
         Return DatArray
     End Function
     Function 返回网页源码1(ByVal 地址 As String) As String
-        Dim A As System.Net.WebClient = New System.Net.WebClient
-        '要用webclient要清除代理问题。
-        A.Proxy = Nothing
-        Return A.DownloadString(地址)
+        Using A As System.Net.WebClient = New System.Net.WebClient
+            '要用webclient要清除代理问题。
+            A.Proxy = Nothing
+            Return A.DownloadString(地址)
+        End Using
     End Function
     Function 返回网页源码2(ByVal 地址 As String) As String
         ' WebBrowser must be created and pumped on an STA thread with a message loop. Otherwise
@@ -263,7 +264,7 @@ Partial Public Class LotteryDataLoader
         newWebb.ScriptErrorsSuppressed = True
         sw.Restart()
         newWebb.Refresh(WebBrowserRefreshOption.Completely)
-        While 是否加载成功.Count <= 4
+        While 是否加载成功.Count <= 4 AndAlso sw.ElapsedMilliseconds < 15000
             If newWebb.ReadyState <> WebBrowserReadyState.Complete Then
                 Application.DoEvents()
             Else
@@ -271,6 +272,7 @@ Partial Public Class LotteryDataLoader
                 Else
                     是否加载成功.Add(newWebb.Url.ToString)
                 End If
+                Application.DoEvents()
             End If
         End While
         sw.Stop()

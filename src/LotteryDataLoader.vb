@@ -98,7 +98,7 @@ Partial Public Class LotteryDataLoader
         Dim 结果 As New 返回网页源码
         Dim 时间 As DateTime
         Try
-            PageContent = ""
+            Dim PageContent As String = ""
             ' Cases 0, 3 and 5 read a count of seconds and add it to a fixed base date. Cases
             ' 1, 2 and 4 piece together date text from page fragments.
             Select Case t
