@@ -155,8 +155,8 @@ Partial Public Class LotteryDataLoader
     End Function
     ''' <summary>
     ''' Reads one year's chart page at a time, starting with the current year and going back. It
-    ''' stops at the row whose issue equals 最新期号, or at year 1975. Only rows newer than 最新期号 are
-    ''' returned.
+    ''' stops at the row whose issue equals 最新期号, at year 1975, or when a page fails to load or
+    ''' parse a second time. Only rows newer than 最新期号 are returned.
     ''' </summary>
     Function 返回六合彩数据(ByVal 最新期号 As String) As List(Of String())
         Dim datSplit As String() = New String(2) {}
@@ -202,7 +202,9 @@ Partial Public Class LotteryDataLoader
                 nowdate = nowdate.AddYears(-1)
 
             Catch ex As Exception
-                GoTo 1
+                失败次数 = 失败次数 + 1
+                If 失败次数 <= 1 Then GoTo 1
+                Exit While
             End Try
         End While
 
