@@ -20,7 +20,6 @@ Partial Public Class LotteryDataLoader
     Private CurrentUrl As String
     Public 编码 As Encoding
     Private UrlList() As String
-    Private PageContent As String
     ''' <summary>
     ''' One entry per route index, filled by 返回时间xc.
     ''' </summary>
