@@ -30,110 +30,112 @@ Partial Public Class LotteryDataLoader
             StringTable.GetString(2698), StringTable.GetString(2718), StringTable.GetString(2738), StringTable.GetString(2758), StringTable.GetString(2778), StringTable.GetString(2798), StringTable.GetString(2818), StringTable.GetString(2838), StringTable.GetString(2858), StringTable.GetString(2878),
             StringTable.GetString(2898), StringTable.GetString(2918), StringTable.GetString(2938), StringTable.GetString(2838), StringTable.GetString(2798), StringTable.GetString(2958), StringTable.GetString(2518), StringTable.GetString(2978), StringTable.GetString(2998), StringTable.GetString(3018)}
         非官方彩票 = New String() {StringTable.GetString(1644), StringTable.GetString(1628), StringTable.GetString(1378), StringTable.GetString(1750), StringTable.GetString(1778), StringTable.GetString(1794)}
-        ' A01, A03, A05 and A08 reuse string ids from the name list. A01 to A04 hold ten entries
-        ' each, A05 to A07 eight, and A08 and A09 eleven.
-        ScheduleTableA01 = New String() {StringTable.GetString(1296), StringTable.GetString(1308), StringTable.GetString(1322), StringTable.GetString(1336), StringTable.GetString(1350), StringTable.GetString(1364), StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1438), StringTable.GetString(1454)}
-        ScheduleTableA02 = New String() {StringTable.GetString(3038), StringTable.GetString(3046), StringTable.GetString(3054), StringTable.GetString(3068), StringTable.GetString(3082), StringTable.GetString(3096), StringTable.GetString(3110), StringTable.GetString(3122), StringTable.GetString(3134), StringTable.GetString(3144)}
-        ScheduleTableA03 = New String() {StringTable.GetString(1296), StringTable.GetString(1308), StringTable.GetString(1322), StringTable.GetString(1350), StringTable.GetString(1364), StringTable.GetString(1392), StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1438), StringTable.GetString(1616)}
-        ScheduleTableA04 = New String() {StringTable.GetString(3156), StringTable.GetString(3164), StringTable.GetString(3174), StringTable.GetString(3190), StringTable.GetString(3206), StringTable.GetString(3222), StringTable.GetString(3232), StringTable.GetString(3256), StringTable.GetString(3274), StringTable.GetString(3292)}
+        ' The Lotteries tables and ScheduleTableA05 reuse string ids from the name list. Routes 0
+        ' and 1 hold ten entries each, ScheduleTableA05 to A07 eight, and route 3 eleven.
+        Route0Lotteries = New String() {StringTable.GetString(1296), StringTable.GetString(1308), StringTable.GetString(1322), StringTable.GetString(1336), StringTable.GetString(1350), StringTable.GetString(1364), StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1438), StringTable.GetString(1454)}
+        Route0Codes = New String() {StringTable.GetString(3038), StringTable.GetString(3046), StringTable.GetString(3054), StringTable.GetString(3068), StringTable.GetString(3082), StringTable.GetString(3096), StringTable.GetString(3110), StringTable.GetString(3122), StringTable.GetString(3134), StringTable.GetString(3144)}
+        Route1Lotteries = New String() {StringTable.GetString(1296), StringTable.GetString(1308), StringTable.GetString(1322), StringTable.GetString(1350), StringTable.GetString(1364), StringTable.GetString(1392), StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1438), StringTable.GetString(1616)}
+        Route1Codes = New String() {StringTable.GetString(3156), StringTable.GetString(3164), StringTable.GetString(3174), StringTable.GetString(3190), StringTable.GetString(3206), StringTable.GetString(3222), StringTable.GetString(3232), StringTable.GetString(3256), StringTable.GetString(3274), StringTable.GetString(3292)}
         ScheduleTableA05 = New String() {StringTable.GetString(1322), StringTable.GetString(1336), StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1438), StringTable.GetString(1454), StringTable.GetString(1560), StringTable.GetString(1572)}
         ScheduleTableA06 = New String() {StringTable.GetString(3054), StringTable.GetString(3068), StringTable.GetString(3308), StringTable.GetString(3324), StringTable.GetString(3340), StringTable.GetString(3356), StringTable.GetString(3372), StringTable.GetString(3384)}
         ScheduleTableA07 = New String() {StringTable.GetString(3396), StringTable.GetString(3402), StringTable.GetString(3408), StringTable.GetString(3416), StringTable.GetString(3424), StringTable.GetString(3432), StringTable.GetString(3440), StringTable.GetString(3446)}
-        ScheduleTableA08 = New String() {StringTable.GetString(1296), StringTable.GetString(1308), StringTable.GetString(1322), StringTable.GetString(1336), StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1438), StringTable.GetString(1454), StringTable.GetString(1560), StringTable.GetString(1572), StringTable.GetString(1584)}
-        ScheduleTableA09 = New String() {StringTable.GetString(3454), StringTable.GetString(3440), StringTable.GetString(3462), StringTable.GetString(3472), StringTable.GetString(3482), StringTable.GetString(3424), StringTable.GetString(3490), StringTable.GetString(3498), StringTable.GetString(3508), StringTable.GetString(3518), StringTable.GetString(3528)}
+        Route3Lotteries = New String() {StringTable.GetString(1296), StringTable.GetString(1308), StringTable.GetString(1322), StringTable.GetString(1336), StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1438), StringTable.GetString(1454), StringTable.GetString(1560), StringTable.GetString(1572), StringTable.GetString(1584)}
+        Route3Codes = New String() {StringTable.GetString(3454), StringTable.GetString(3440), StringTable.GetString(3462), StringTable.GetString(3472), StringTable.GetString(3482), StringTable.GetString(3424), StringTable.GetString(3490), StringTable.GetString(3498), StringTable.GetString(3508), StringTable.GetString(3518), StringTable.GetString(3528)}
 
-        ' From A10 to A27, each even-numbered table lists lottery names, and the odd-numbered
-        ' table after it has the same number of entries: 1, 1, 1, 18, 2, 8, 11, 2 and 1.
-        ScheduleTableA10 = New String() {StringTable.GetString(1364)}
-        ScheduleTableA11 = New String() {StringTable.GetString(3538)}
-        ScheduleTableA12 = New String() {StringTable.GetString(1524)}
-        ScheduleTableA13 = New String() {StringTable.GetString(3554)}
-        ScheduleTableA14 = New String() {StringTable.GetString(1542)}
-        ScheduleTableA15 = New String() {StringTable.GetString(3570)}
-        ScheduleTableA16 = New String() {StringTable.GetString(1322), StringTable.GetString(1350), StringTable.GetString(1364), StringTable.GetString(1378), StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1438), StringTable.GetString(1686), StringTable.GetString(1702),
+        ' From route 4 to route 13, each Lotteries table lists lottery names, and its Codes table
+        ' has the same number of entries: 1, 1, 1, 18, 2, 8, 11, 2 and 1.
+        Route4Lotteries = New String() {StringTable.GetString(1364)}
+        Route4Codes = New String() {StringTable.GetString(3538)}
+        Route5Lotteries = New String() {StringTable.GetString(1524)}
+        Route5Codes = New String() {StringTable.GetString(3554)}
+        Route6Lotteries = New String() {StringTable.GetString(1542)}
+        Route6Codes = New String() {StringTable.GetString(3570)}
+        Route7Lotteries = New String() {StringTable.GetString(1322), StringTable.GetString(1350), StringTable.GetString(1364), StringTable.GetString(1378), StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1438), StringTable.GetString(1686), StringTable.GetString(1702),
             StringTable.GetString(1616), StringTable.GetString(1628), StringTable.GetString(1656), StringTable.GetString(1718), StringTable.GetString(1734), StringTable.GetString(1750), StringTable.GetString(1766), StringTable.GetString(1560), StringTable.GetString(1816)}
-        ' The empty string at index 15 keeps A17 at 18 entries, the same count as A16.
-        ScheduleTableA17 = New String() {StringTable.GetString(3588), StringTable.GetString(3602), StringTable.GetString(3616), StringTable.GetString(3630), StringTable.GetString(3644), StringTable.GetString(3658), StringTable.GetString(3672), StringTable.GetString(3686), StringTable.GetString(3700),
+        ' The empty string at index 15 keeps Route7Codes at 18 entries, the same count as
+        ' Route7Lotteries.
+        Route7Codes = New String() {StringTable.GetString(3588), StringTable.GetString(3602), StringTable.GetString(3616), StringTable.GetString(3630), StringTable.GetString(3644), StringTable.GetString(3658), StringTable.GetString(3672), StringTable.GetString(3686), StringTable.GetString(3700),
             StringTable.GetString(3714), StringTable.GetString(3728), StringTable.GetString(3742), StringTable.GetString(3756), StringTable.GetString(3770), StringTable.GetString(3784), "", StringTable.GetString(3798), StringTable.GetString(3812)}
-        ScheduleTableA18 = New String() {StringTable.GetString(1322), StringTable.GetString(1336)}
-        ScheduleTableA19 = New String() {StringTable.GetString(3054), StringTable.GetString(3068)}
-        ScheduleTableA20 = New String() {StringTable.GetString(1322), StringTable.GetString(1336), StringTable.GetString(1364), StringTable.GetString(1350), StringTable.GetString(1438), StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1616)}
-        ScheduleTableA21 = New String() {StringTable.GetString(3054), StringTable.GetString(3068), StringTable.GetString(3096), StringTable.GetString(3082), StringTable.GetString(3826), StringTable.GetString(3840), StringTable.GetString(3854), StringTable.GetString(3868)}
-        ScheduleTableA22 = New String() {StringTable.GetString(1322), StringTable.GetString(1336), StringTable.GetString(1364), StringTable.GetString(1350), StringTable.GetString(1406), StringTable.GetString(1438), StringTable.GetString(1422), StringTable.GetString(1616), StringTable.GetString(1644), StringTable.GetString(1656), StringTable.GetString(1816)}
-        ScheduleTableA23 = New String() {StringTable.GetString(3880), StringTable.GetString(3068), StringTable.GetString(3096), StringTable.GetString(3082), StringTable.GetString(3902), StringTable.GetString(3340), StringTable.GetString(3324), StringTable.GetString(3868), StringTable.GetString(3916), StringTable.GetString(3928), StringTable.GetString(3944)}
-        ScheduleTableA24 = New String() {StringTable.GetString(1616), StringTable.GetString(1672)}
-        ScheduleTableA25 = New String() {StringTable.GetString(3956), StringTable.GetString(3968)}
-        ScheduleTableA26 = New String() {StringTable.GetString(1322)}
-        ScheduleTableA27 = New String() {StringTable.GetString(3054)}
+        Route8Lotteries = New String() {StringTable.GetString(1322), StringTable.GetString(1336)}
+        Route8Codes = New String() {StringTable.GetString(3054), StringTable.GetString(3068)}
+        Route9Lotteries = New String() {StringTable.GetString(1322), StringTable.GetString(1336), StringTable.GetString(1364), StringTable.GetString(1350), StringTable.GetString(1438), StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1616)}
+        Route9Codes = New String() {StringTable.GetString(3054), StringTable.GetString(3068), StringTable.GetString(3096), StringTable.GetString(3082), StringTable.GetString(3826), StringTable.GetString(3840), StringTable.GetString(3854), StringTable.GetString(3868)}
+        Route11Lotteries = New String() {StringTable.GetString(1322), StringTable.GetString(1336), StringTable.GetString(1364), StringTable.GetString(1350), StringTable.GetString(1406), StringTable.GetString(1438), StringTable.GetString(1422), StringTable.GetString(1616), StringTable.GetString(1644), StringTable.GetString(1656), StringTable.GetString(1816)}
+        Route11Codes = New String() {StringTable.GetString(3880), StringTable.GetString(3068), StringTable.GetString(3096), StringTable.GetString(3082), StringTable.GetString(3902), StringTable.GetString(3340), StringTable.GetString(3324), StringTable.GetString(3868), StringTable.GetString(3916), StringTable.GetString(3928), StringTable.GetString(3944)}
+        Route12Lotteries = New String() {StringTable.GetString(1616), StringTable.GetString(1672)}
+        Route12Codes = New String() {StringTable.GetString(3956), StringTable.GetString(3968)}
+        Route13Lotteries = New String() {StringTable.GetString(1322)}
+        Route13Codes = New String() {StringTable.GetString(3054)}
 
-        ' These assignments share the arrays rather than copying them. A28, A30, A32 and A34 are
-        ' the same object as A16, and A29, A31, A33 and A35 the same as A17, so writing an element
-        ' through any of them changes all of them.
-        ScheduleTableA28 = ScheduleTableA16
-        ScheduleTableA29 = ScheduleTableA17
-        ScheduleTableA30 = ScheduleTableA16
-        ScheduleTableA31 = ScheduleTableA17
-        ScheduleTableA32 = ScheduleTableA16
-        ScheduleTableA33 = ScheduleTableA17
-        ScheduleTableA34 = ScheduleTableA16
-        ScheduleTableA35 = ScheduleTableA17
-        ScheduleTableA36 = New String() {StringTable.GetString(1322), StringTable.GetString(1350), StringTable.GetString(1364), StringTable.GetString(1378), StringTable.GetString(1560), StringTable.GetString(1616), StringTable.GetString(1628), StringTable.GetString(1656), StringTable.GetString(1644), StringTable.GetString(1794)}
-        ScheduleTableA37 = New String() {StringTable.GetString(3980), StringTable.GetString(3996), StringTable.GetString(4012), StringTable.GetString(4028), StringTable.GetString(4044), StringTable.GetString(3868), StringTable.GetString(4058), StringTable.GetString(4076), StringTable.GetString(3916), StringTable.GetString(4094)}
-        ScheduleTableA38 = New String() {StringTable.GetString(1322), StringTable.GetString(1350), StringTable.GetString(1364), StringTable.GetString(1778), StringTable.GetString(1616), StringTable.GetString(1656), StringTable.GetString(1422), StringTable.GetString(1766)}
-        ScheduleTableA39 = New String() {StringTable.GetString(4106), StringTable.GetString(3402), StringTable.GetString(3396), StringTable.GetString(4112), StringTable.GetString(4120), StringTable.GetString(4128), StringTable.GetString(4136), StringTable.GetString(4144)}
-        ScheduleTableA40 = New String() {StringTable.GetString(1628), StringTable.GetString(1794)}
-        ScheduleTableA41 = New String() {StringTable.GetString(4152), StringTable.GetString(4170)}
+        ' These assignments share the arrays rather than copying them. Routes 14 to 17 use the
+        ' same Lotteries and Codes objects as route 7, so writing an element through any of them
+        ' changes all of them.
+        Route14Lotteries = Route7Lotteries
+        Route14Codes = Route7Codes
+        Route15Lotteries = Route7Lotteries
+        Route15Codes = Route7Codes
+        Route16Lotteries = Route7Lotteries
+        Route16Codes = Route7Codes
+        Route17Lotteries = Route7Lotteries
+        Route17Codes = Route7Codes
+        Route18Lotteries = New String() {StringTable.GetString(1322), StringTable.GetString(1350), StringTable.GetString(1364), StringTable.GetString(1378), StringTable.GetString(1560), StringTable.GetString(1616), StringTable.GetString(1628), StringTable.GetString(1656), StringTable.GetString(1644), StringTable.GetString(1794)}
+        Route18Codes = New String() {StringTable.GetString(3980), StringTable.GetString(3996), StringTable.GetString(4012), StringTable.GetString(4028), StringTable.GetString(4044), StringTable.GetString(3868), StringTable.GetString(4058), StringTable.GetString(4076), StringTable.GetString(3916), StringTable.GetString(4094)}
+        Route19Lotteries = New String() {StringTable.GetString(1322), StringTable.GetString(1350), StringTable.GetString(1364), StringTable.GetString(1778), StringTable.GetString(1616), StringTable.GetString(1656), StringTable.GetString(1422), StringTable.GetString(1766)}
+        Route19Codes = New String() {StringTable.GetString(4106), StringTable.GetString(3402), StringTable.GetString(3396), StringTable.GetString(4112), StringTable.GetString(4120), StringTable.GetString(4128), StringTable.GetString(4136), StringTable.GetString(4144)}
+        Route20Lotteries = New String() {StringTable.GetString(1628), StringTable.GetString(1794)}
+        Route20Codes = New String() {StringTable.GetString(4152), StringTable.GetString(4170)}
         ScheduleTableA42 = New String() {StringTable.GetString(1806)}
         ScheduleTableA43 = New String() {StringTable.GetString(4152), StringTable.GetString(4170)}
-        ScheduleTableA44 = New String() {StringTable.GetString(1322), StringTable.GetString(1350), StringTable.GetString(1778), StringTable.GetString(1616), StringTable.GetString(1656), StringTable.GetString(1422)}
-        ScheduleTableA45 = New String() {StringTable.GetString(3054), StringTable.GetString(3082), StringTable.GetString(4188), StringTable.GetString(3292), StringTable.GetString(3928), StringTable.GetString(3324)}
+        Route22Lotteries = New String() {StringTable.GetString(1322), StringTable.GetString(1350), StringTable.GetString(1778), StringTable.GetString(1616), StringTable.GetString(1656), StringTable.GetString(1422)}
+        Route22Codes = New String() {StringTable.GetString(3054), StringTable.GetString(3082), StringTable.GetString(4188), StringTable.GetString(3292), StringTable.GetString(3928), StringTable.GetString(3324)}
         ScheduleTableA46 = New String() {StringTable.GetString(1406), StringTable.GetString(1422), StringTable.GetString(1438), StringTable.GetString(1686), StringTable.GetString(4204), StringTable.GetString(4220), StringTable.GetString(4236), StringTable.GetString(4252)}
 
-        ' A47 holds one element, an empty string, so its Length is 1, not 0.
+        ' ScheduleTableA47 holds one element, an empty string, so its Length is 1, not 0.
         ScheduleTableA47 = New String() {""}
-        ' DayCounts and PeriodGroups both have 17 entries and pair by position. DayCounts(0) = 4
-        ' goes with A10, DayCounts(3) = 7 with A16, and DayCounts(16) = 22 with A44. Inserting
-        ' into one list without the other shifts every later pair. PeriodGroups holds the tables
-        ' themselves, so its A28 to A34 slots are the A16 array.
-        DayCounts = New Integer() {4, 5, 6, 7, 8, 9, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 22}
-        PeriodGroups = New String()() {ScheduleTableA10, ScheduleTableA12, ScheduleTableA14, ScheduleTableA16, ScheduleTableA18, ScheduleTableA20, ScheduleTableA22, ScheduleTableA24, ScheduleTableA26, ScheduleTableA28, ScheduleTableA30, ScheduleTableA32, ScheduleTableA34, ScheduleTableA36, ScheduleTableA38, ScheduleTableA40, ScheduleTableA44}
+        ' RouteNumbers and RouteLotteries both have 17 entries and pair by position.
+        ' RouteNumbers(0) = 4 goes with Route4Lotteries, RouteNumbers(3) = 7 with Route7Lotteries,
+        ' and RouteNumbers(16) = 22 with Route22Lotteries. Inserting into one list without the
+        ' other shifts every later pair. RouteLotteries holds the tables themselves, so its route
+        ' 14 to 17 slots are the Route7Lotteries array.
+        RouteNumbers = New Integer() {4, 5, 6, 7, 8, 9, 11, 12, 13, 14, 15, 16, 17, 18, 19, 20, 22}
+        RouteLotteries = New String()() {Route4Lotteries, Route5Lotteries, Route6Lotteries, Route7Lotteries, Route8Lotteries, Route9Lotteries, Route11Lotteries, Route12Lotteries, Route13Lotteries, Route14Lotteries, Route15Lotteries, Route16Lotteries, Route17Lotteries, Route18Lotteries, Route19Lotteries, Route20Lotteries, Route22Lotteries}
         StatusLabel = New ToolStripStatusLabel
 
-        CurrentUrl = ""
+        CookieHeader = ""
         编码 = System.Text.Encoding.GetEncoding(StringTable.GetString(4268))
         ' Both threads are only created here. A Thread can be started just once, so every
         ' construction needs new ones.
-        WorkerThreadA = New Thread(AddressOf CheckVersion)
-        WorkerThreadB = New Thread(AddressOf SendTrackingData)
-        ErrorCodes = New List(Of Integer)
-        ErrorMessages = New List(Of String)
-        RetryTimes = New List(Of Date)
-        RouteIndexes = New List(Of Integer)
+        VersionThread = New Thread(AddressOf CheckVersion)
+        TrackingThread = New Thread(AddressOf SendTrackingData)
+        ProbeRoutes = New List(Of Integer)
+        ProbeNewestIssues = New List(Of String)
+        ProbeUpdateTimes = New List(Of Date)
+        ProbeMilliseconds = New List(Of Integer)
         _responseText = ""
 
-        TimeStrings = New List(Of String)
-        LinkStrings = New List(Of String)
+        DrawNumbers = New List(Of String)
+        DrawTimes = New List(Of String)
 
-        ' 禁止换线路 is reset only when IsInitialized is True; otherwise it keeps its earlier value.
-        If IsInitialized = True Then
+        ' 禁止换线路 is reset only when IsProbing is True; otherwise it keeps its earlier value.
+        If IsProbing = True Then
             禁止换线路 = False
         End If
         ' When a request is already counted, construction stops here. All tables and lists above
         ' have been rebuilt, but neither thread starts. This method only ever raises the count,
         ' never lowers it.
-        If ActiveRequestCount > 0 Then
+        If ThreadStartCount > 0 Then
             Exit Sub
         End If
-        ActiveRequestCount += 1
+        ThreadStartCount += 1
         ' This setting is shared by every control in the process, not just this loader. It lets
         ' the worker threads touch controls without the cross-thread InvalidOperationException.
         Control.CheckForIllegalCrossThreadCalls = False
         ' The apartment state must be set before Start, or a ThreadStateException is thrown.
-        WorkerThreadB.SetApartmentState(ApartmentState.STA)
+        TrackingThread.SetApartmentState(ApartmentState.STA)
         ' A background thread does not keep the process running after the last foreground thread
         ' ends.
-        WorkerThreadB.IsBackground = True
-        WorkerThreadB.Start()
+        TrackingThread.IsBackground = True
+        TrackingThread.Start()
 
         ' The reporting thread has already started, so it runs whatever the title is. Only the
         ' version check is skipped when the title contains either string, and in that case 版本号 is
@@ -147,8 +149,8 @@ Partial Public Class LotteryDataLoader
 
         版本号 = ""
         ' Reached only when the title contains neither string.
-        WorkerThreadA.IsBackground = True
-        WorkerThreadA.Start()
+        VersionThread.IsBackground = True
+        VersionThread.Start()
 
     End Sub
 End Class

@@ -37,11 +37,11 @@ Partial Public Class LotteryDataLoader
 label_01:
         ' The current line is kept only if its group lists this lottery. Otherwise the line is set
         ' to the first group that lists it, 获取最快线路 runs, and nothing is returned this round.
-        If Array.IndexOf(DayCounts, 线路) <> -1 AndAlso PeriodGroups(Array.IndexOf(DayCounts, 线路)).Contains(彩票名称) Then GoTo label_10
+        If Array.IndexOf(RouteNumbers, 线路) <> -1 AndAlso RouteLotteries(Array.IndexOf(RouteNumbers, 线路)).Contains(彩票名称) Then GoTo label_10
 
-        For for_Line_Order_i = 0 To DayCounts.Length - 1
-            If PeriodGroups(for_Line_Order_i).Contains(彩票名称) Then
-                线路 = DayCounts(for_Line_Order_i)
+        For for_Line_Order_i = 0 To RouteNumbers.Length - 1
+            If RouteLotteries(for_Line_Order_i).Contains(彩票名称) Then
+                线路 = RouteNumbers(for_Line_Order_i)
                 获取最快线路()
                 Return lst_Data
             End If
@@ -122,12 +122,12 @@ label_10:
                 农历 = 返回农历(Now.AddDays(1 - for_I))
                 If 非官方彩票.Contains(彩票名称) = False Then
 
-                    If (农历.Contains("周六") AndAlso 农历.Contains("第") AndAlso Array.IndexOf(SpecialDates, Split(农历, "第")(1), 0, 6) <> -1) OrElse (农历.Contains("休市") AndAlso Split(农历, "休市")(1) = "周六") Then
+                    If (农历.Contains("周六") AndAlso 农历.Contains("第") AndAlso Array.IndexOf(NumeralNames, Split(农历, "第")(1), 0, 6) <> -1) OrElse (农历.Contains("休市") AndAlso Split(农历, "休市")(1) = "周六") Then
 
-                        If 农历.Contains("周六") AndAlso 农历.Contains("第") AndAlso Array.IndexOf(SpecialDates, Split(农历, "第")(1), 0, 6) <> -1 Then
-                            ' The number of pages skipped is the position in SpecialDates plus
+                        If 农历.Contains("周六") AndAlso 农历.Contains("第") AndAlso Array.IndexOf(NumeralNames, Split(农历, "第")(1), 0, 6) <> -1 Then
+                            ' The number of pages skipped is the position in NumeralNames plus
                             ' one. Position 2 skips 3 pages.
-                            int_Line_Order = Array.IndexOf(SpecialDates, Split(农历, "第")(1)) + 1
+                            int_Line_Order = Array.IndexOf(NumeralNames, Split(农历, "第")(1)) + 1
                             for_I += int_Line_Order
                             Continue Do
                         End If

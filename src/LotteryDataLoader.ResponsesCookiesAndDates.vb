@@ -37,7 +37,7 @@ Partial Public Class LotteryDataLoader
 
             'Cookie 添加
             Request.CookieContainer = New CookieContainer
-            Request.CookieContainer.SetCookies(post参数.PostPageUri, CurrentUrl)
+            Request.CookieContainer.SetCookies(post参数.PostPageUri, CookieHeader)
 
 
             If post参数.Proxy IsNot Nothing AndAlso post参数.Proxy <> "" Then
@@ -80,8 +80,8 @@ Partial Public Class LotteryDataLoader
 
 
             '读取get后的cookie
-            CurrentUrl = request.CookieContainer.GetCookieHeader(get参数.GetPageUri)
-            CurrentUrl = CurrentUrl.Replace(";", ";")
+            CookieHeader = request.CookieContainer.GetCookieHeader(get参数.GetPageUri)
+            CookieHeader = CookieHeader.Replace(";", ";")
 
 
             request.Abort()
@@ -227,8 +227,8 @@ Partial Public Class LotteryDataLoader
 
     '提取所有期号及其开始销售倒计时时间
     Private Sub 返回理论期号()
-        TimeStrings.Clear()
-        LinkStrings.Clear()
+        DrawNumbers.Clear()
+        DrawTimes.Clear()
         Dim year As String = Format(Now, "yyyy-MM-dd")
         Dim time As Date
 
@@ -242,34 +242,34 @@ Partial Public Class LotteryDataLoader
             xh = "yyyyMMdd-ddd"
             time = Date.Parse("00:10")
             For i = 1 To 23
-                TimeStrings.Add(Format(i, "000"))
-                LinkStrings.Add(Format(time, "HH:mm"))
+                DrawNumbers.Add(Format(i, "000"))
+                DrawTimes.Add(Format(time, "HH:mm"))
                 time = time.AddMinutes(5)
             Next
             time = Date.Parse("10:00")
             For i = 24 To 96
-                TimeStrings.Add(Format(i, "000"))
-                LinkStrings.Add(Format(time, "HH:mm"))
+                DrawNumbers.Add(Format(i, "000"))
+                DrawTimes.Add(Format(time, "HH:mm"))
                 time = time.AddMinutes(10)
             Next
             time = Date.Parse("22:05")
             For i = 97 To 120
-                TimeStrings.Add(Format(i, "000"))
-                LinkStrings.Add(Format(time, "HH:mm"))
+                DrawNumbers.Add(Format(i, "000"))
+                DrawTimes.Add(Format(time, "HH:mm"))
                 time = time.AddMinutes(5)
             Next
         ElseIf 彩票名称 = "新疆时时彩" Then
             xh = "yyyyMMdd-ddd"
             time = Date.Parse("10:00")
             For i = 1 To 83
-                TimeStrings.Add(Format(i, "000"))
-                LinkStrings.Add(Format(time, "HH:mm"))
+                DrawNumbers.Add(Format(i, "000"))
+                DrawTimes.Add(Format(time, "HH:mm"))
                 time = time.AddMinutes(10)
             Next
             time = Date.Parse("23:20")
             For i = 84 To 96
-                TimeStrings.Add(Format(i, "000"))
-                LinkStrings.Add(Format(time, "HH:mm"))
+                DrawNumbers.Add(Format(i, "000"))
+                DrawTimes.Add(Format(time, "HH:mm"))
                 time = time.AddMinutes(10)
             Next
         ElseIf 彩票名称 = "福彩4D" Then
@@ -277,16 +277,16 @@ Partial Public Class LotteryDataLoader
             xh = "yyyyMMdd-ddd"
             time = Date.Parse(首开时间(index))
             For i = 1 To 一天或年销售期数(index)
-                TimeStrings.Add(Format(i, "000"))
-                LinkStrings.Add(Format(time, "HH:mm"))
+                DrawNumbers.Add(Format(i, "000"))
+                DrawTimes.Add(Format(time, "HH:mm"))
                 time = time.AddMinutes(30)
             Next
         Else
             xh = "yyyyMMdd-ddd"
             time = Date.Parse(首开时间(index))
             For i = 1 To 一天或年销售期数(index)
-                TimeStrings.Add(Format(i, "000"))
-                LinkStrings.Add(Format(time, "HH:mm"))
+                DrawNumbers.Add(Format(i, "000"))
+                DrawTimes.Add(Format(time, "HH:mm"))
                 time = time.AddMinutes(10)
             Next
         End If
@@ -296,7 +296,7 @@ Partial Public Class LotteryDataLoader
         返回理论期号()
         Dim 标志 = 标准期号.Split("-")(1)
         Dim year As String
-        year = 标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2) & " " & LinkStrings(TimeStrings.IndexOf(标志))
+        year = 标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2) & " " & DrawTimes(DrawNumbers.IndexOf(标志))
 
         Return Date.Parse(year).AddMinutes(-1)
 
@@ -305,15 +305,15 @@ Partial Public Class LotteryDataLoader
         返回理论期号()
         Dim nowTime As Date = Now
 
-        For a = 0 To LinkStrings.Count - 1
+        For a = 0 To DrawTimes.Count - 1
 
-            If LinkStrings(a) > Format(nowTime, "HH:mm") Then
+            If DrawTimes(a) > Format(nowTime, "HH:mm") Then
 
 
-                If nowTime < (Date.Parse(Format(Now, "yyyy-MM-dd") & " " & LinkStrings(a))).AddSeconds(-提前截止秒数) Then
-                    Return Format(Now, "yyyyMMdd-") & TimeStrings(a Mod TimeStrings.Count)
+                If nowTime < (Date.Parse(Format(Now, "yyyy-MM-dd") & " " & DrawTimes(a))).AddSeconds(-提前截止秒数) Then
+                    Return Format(Now, "yyyyMMdd-") & DrawNumbers(a Mod DrawNumbers.Count)
                 End If
-                Return Format(Now, "yyyyMMdd-") & TimeStrings((a + 1) Mod TimeStrings.Count)
+                Return Format(Now, "yyyyMMdd-") & DrawNumbers((a + 1) Mod DrawNumbers.Count)
 
 
 
@@ -326,8 +326,8 @@ Partial Public Class LotteryDataLoader
         Dim nowTime As Date = Now
         Dim year As String = 返回理论当前销售期(提前截止秒数)
         Dim 标志 = year.Split("-")(1)
-        Dim d As Date = (Date.Parse(Format(Now, "yyyy-MM-dd") & " " & LinkStrings(CInt(标志) - 1))).AddSeconds(-提前截止秒数)
-        LastUpdateTime = d
+        Dim d As Date = (Date.Parse(Format(Now, "yyyy-MM-dd") & " " & DrawTimes(CInt(标志) - 1))).AddSeconds(-提前截止秒数)
+        LastSaleCloseTime = d
         Return d
 
     End Function
@@ -339,18 +339,18 @@ Partial Public Class LotteryDataLoader
         time = Date.Parse(标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2))
         If 彩票名称 = "重庆时时彩" Then
             If 标志 = "120" Then
-                Return Date.Parse(Format(time.AddDays(1), "yyyy-MM-dd") & " " & LinkStrings(TimeStrings.IndexOf(标志)))
+                Return Date.Parse(Format(time.AddDays(1), "yyyy-MM-dd") & " " & DrawTimes(DrawNumbers.IndexOf(标志)))
 
 
             End If
-            Return Date.Parse(Format(time, "yyyy-MM-dd") & " " & LinkStrings(TimeStrings.IndexOf(标志)))
+            Return Date.Parse(Format(time, "yyyy-MM-dd") & " " & DrawTimes(DrawNumbers.IndexOf(标志)))
 
         ElseIf 彩票名称 = "新疆时时彩" AndAlso CInt(标志) >= 84 Then
 
-            Return Date.Parse(Format(time.AddDays(1), "yyyy-MM-dd") & " " & LinkStrings(TimeStrings.IndexOf(标志)))
+            Return Date.Parse(Format(time.AddDays(1), "yyyy-MM-dd") & " " & DrawTimes(DrawNumbers.IndexOf(标志)))
 
         Else
-            Return Date.Parse(Format(time, "yyyy-MM-dd") & " " & LinkStrings(TimeStrings.IndexOf(标志)))
+            Return Date.Parse(Format(time, "yyyy-MM-dd") & " " & DrawTimes(DrawNumbers.IndexOf(标志)))
         End If
 
 
@@ -365,7 +365,7 @@ Partial Public Class LotteryDataLoader
             Dim nAnimal As Integer
             nCyl = (year - 4) Mod 10
             nAnimal = (year - 4) Mod 12
-            Return StemNames(nCyl) + BranchNamesA(nAnimal) + "年(" + BranchNamesB(nAnimal) + "年)"
+            Return StemNames(nCyl) + BranchNames(nAnimal) + "年(" + ZodiacNames(nAnimal) + "年)"
         Else : Throw New ArgumentOutOfRangeException("year")
         End If
     End Function
@@ -373,7 +373,7 @@ Partial Public Class LotteryDataLoader
     Public Shared Function GetLunisolarMonth(ByVal month As Integer) As String
 
         If month < 13 AndAlso month > 0 Then
-            Return BranchNamesC(month - 1)
+            Return MonthNames(month - 1)
         Else : Throw New ArgumentOutOfRangeException("month")
         End If
     End Function
@@ -383,9 +383,9 @@ Partial Public Class LotteryDataLoader
         If day > 0 AndAlso day < 32 Then
             Select Case day
                 Case 20, 30
-                    Return SpecialDates(Math.Floor((day - 1) / 10)) + ShortNames(1)
+                    Return NumeralNames(Math.Floor((day - 1) / 10)) + DayPrefixes(1)
                 Case Else
-                    Return ShortNames(Math.Floor((day - 1) / 10)) + SpecialDates(((day - 1) Mod 10))
+                    Return DayPrefixes(Math.Floor((day - 1) / 10)) + NumeralNames(((day - 1) Mod 10))
             End Select
         Else : Throw New ArgumentOutOfRangeException("day")
         End If
@@ -414,7 +414,7 @@ Partial Public Class LotteryDataLoader
 #End Region
 
     '获取本机时间戳（毫秒）
-    Private Function ElapsedMilliseconds() As String
+    Private Function TimestampMilliseconds() As String
         Return CLng((Now - Date.Parse("1970-1-1 8:00:00")).TotalMilliseconds).ToString
 
     End Function

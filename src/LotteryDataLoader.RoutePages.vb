@@ -54,18 +54,18 @@ Partial Public Class LotteryDataLoader
                     End If
                 End If
                 编码 = System.Text.Encoding.UTF8
-                ' Array.IndexOf gives -1 when 彩票名称 is not in ScheduleTableA01.
-                ' ScheduleTableA02(-1) then throws outside the Try and the exception reaches
+                ' Array.IndexOf gives -1 when 彩票名称 is not in Route0Lotteries.
+                ' Route0Codes(-1) then throws outside the Try and the exception reaches
                 ' the caller. The two tables must stay index-aligned.
-                j = Array.IndexOf(ScheduleTableA01, 彩票名称)
+                j = Array.IndexOf(Route0Lotteries, 彩票名称)
                 If {StringTable.GfVYcw6Lte(1406), StringTable.GfVYcw6Lte(1454), StringTable.GfVYcw6Lte(1350), StringTable.GfVYcw6Lte(1336), StringTable.GfVYcw6Lte(1364)}.Contains(彩票名称) Then
                     ' The number appended is -(numofp - 1). numofp 1 gives "0", numofp 2 gives
                     ' "-1", and numofp 3 gives "-2".
-                    url1 = New Uri(StringTable.GfVYcw6Lte(4876) & ScheduleTableA02(j) & StringTable.GfVYcw6Lte(4972) & -(numofp - 1))
+                    url1 = New Uri(StringTable.GfVYcw6Lte(4876) & Route0Codes(j) & StringTable.GfVYcw6Lte(4972) & -(numofp - 1))
                 Else
-                    url1 = New Uri(StringTable.GfVYcw6Lte(4876) & ScheduleTableA02(j) & StringTable.GfVYcw6Lte(4988) & -(numofp - 1))
+                    url1 = New Uri(StringTable.GfVYcw6Lte(4876) & Route0Codes(j) & StringTable.GfVYcw6Lte(4988) & -(numofp - 1))
                 End If
-                url2 = New Uri(StringTable.GfVYcw6Lte(4876) & ScheduleTableA02(j))
+                url2 = New Uri(StringTable.GfVYcw6Lte(4876) & Route0Codes(j))
                 runcho = New 返回网页源码
                 html1 = runcho.DownloadPage(url1.ToString, System.Text.Encoding.UTF8)
                 ' Empty text means the download failed. Once the retry is used up, or when
@@ -192,11 +192,11 @@ Partial Public Class LotteryDataLoader
                     数字型 = StringTable.GfVYcw6Lte(4838)
                 End If
                 编码 = System.Text.Encoding.GetEncoding(StringTable.GfVYcw6Lte(4268))
-                ' For an unlisted name, i is -1 and ScheduleTableA04(i) throws outside the
+                ' For an unlisted name, i is -1 and Route1Codes(i) throws outside the
                 ' Try.
-                i = Array.IndexOf(ScheduleTableA03, 彩票名称)
-                url1 = New Uri(StringTable.GfVYcw6Lte(5140) & ScheduleTableA04(i) & StringTable.GfVYcw6Lte(5204) & 页号)
-                url2 = New Uri(StringTable.GfVYcw6Lte(5140) & ScheduleTableA04(i) & StringTable.GfVYcw6Lte(5244))
+                i = Array.IndexOf(Route1Lotteries, 彩票名称)
+                url1 = New Uri(StringTable.GfVYcw6Lte(5140) & Route1Codes(i) & StringTable.GfVYcw6Lte(5204) & 页号)
+                url2 = New Uri(StringTable.GfVYcw6Lte(5140) & Route1Codes(i) & StringTable.GfVYcw6Lte(5244))
                 runcho = New 返回网页源码
                 html1 = runcho.DownloadPage(url1.ToString, System.Text.Encoding.GetEncoding(StringTable.GfVYcw6Lte(4268)))
                 If html1 = "" And stopxc = False Then
@@ -319,7 +319,7 @@ Partial Public Class LotteryDataLoader
                 url2 = New Uri(StringTable.GfVYcw6Lte(5326))
                 url1 = New Uri(StringTable.GfVYcw6Lte(5326))
                 html1 = ""
-                rjsp = FetchPageWithReferer(url2, CurrentUrl, url2)
+                rjsp = FetchPageWithReferer(url2, CookieHeader, url2)
                 If rjsp = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
                     If 失败次数 <= 1 Then
@@ -419,16 +419,16 @@ Partial Public Class LotteryDataLoader
                     数字型 = StringTable.GfVYcw6Lte(4838)
                 End If
                 编码 = System.Text.Encoding.UTF8
-                j = Array.IndexOf(ScheduleTableA08, 彩票名称)
+                j = Array.IndexOf(Route3Lotteries, 彩票名称)
                 If 页号 = 1 Then
 
                     ' An inner loop retries page 1. Its Continue Do re-enters this inner loop,
                     ' not the outer one, and Exit Do leaves it to set the status.
                     Do
                         Try
-                            url1 = New Uri(StringTable.GfVYcw6Lte(5624) & ScheduleTableA09(j) & StringTable.GfVYcw6Lte(5782) & Format(Now, StringTable.GfVYcw6Lte(5798)))
+                            url1 = New Uri(StringTable.GfVYcw6Lte(5624) & Route3Codes(j) & StringTable.GfVYcw6Lte(5782) & Format(Now, StringTable.GfVYcw6Lte(5798)))
 
-                            html1 = FetchPageWithReferer(url1, CurrentUrl, url1)
+                            html1 = FetchPageWithReferer(url1, CookieHeader, url1)
                             ' An empty page counts a failure and restarts the inner loop
                             ' while the counter is at most 1.
                             If html1 = "" And stopxc = False Then
@@ -515,8 +515,8 @@ Partial Public Class LotteryDataLoader
 
                     衍生 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(5798))
                     ' The day is 页号 - 1 days back: 页号 2 is yesterday and 页号 3 is two days ago.
-                    url1 = New Uri(StringTable.GfVYcw6Lte(5924) & ScheduleTableA09(j) & StringTable.GfVYcw6Lte(6008) & 衍生)
-                    html1 = FetchPageWithReferer(url1, CurrentUrl, url1)
+                    url1 = New Uri(StringTable.GfVYcw6Lte(5924) & Route3Codes(j) & StringTable.GfVYcw6Lte(6008) & 衍生)
+                    html1 = FetchPageWithReferer(url1, CookieHeader, url1)
                     If html1 = "" And stopxc = False Then
                         失败次数 = 失败次数 + 1
                         If 失败次数 <= 1 Then
@@ -617,13 +617,13 @@ Partial Public Class LotteryDataLoader
                 End If
                 数组1 = 衍生.Split("-")
                 编码 = System.Text.Encoding.GetEncoding(StringTable.GfVYcw6Lte(4268))
-                j = Array.IndexOf(ScheduleTableA12, 彩票名称)
+                j = Array.IndexOf(Route5Lotteries, 彩票名称)
                 url1 = New Uri(StringTable.GfVYcw6Lte(6076))
                 If 页号 = 1 Then
                     ' Assumes the 5798 format yields three dash-separated parts, which are
                     ' used here as parts 0, 1 and 2.
                     url2 = New Uri(StringTable.GfVYcw6Lte(6170) & 数组1(0) & StringTable.GfVYcw6Lte(6282) & 数组1(1) & StringTable.GfVYcw6Lte(6306) & 数组1(2))
-                    html2 = FetchPageWithReferer(url1, CurrentUrl, url2)
+                    html2 = FetchPageWithReferer(url1, CookieHeader, url2)
                     ' As with the second page of 线路 4, an empty page counts a failure.
                     If html2 = "" And stopxc = False Then
                         失败次数 = 失败次数 + 1
@@ -648,7 +648,7 @@ Partial Public Class LotteryDataLoader
                     ' counter entering at 0 this makes at most two attempts (0 to 1 repeats, 1
                     ' to 2 stops). A True stopxc or a non-empty page ends the loop at once.
                     Do
-                        html2 = FetchPageWithReferer(url1, CurrentUrl, url2)
+                        html2 = FetchPageWithReferer(url1, CookieHeader, url2)
 
                         If html2 <> "" Or stopxc = True Then
                             Exit Do
@@ -658,7 +658,7 @@ Partial Public Class LotteryDataLoader
                 Else
                     ' Later pages put 衍生 straight into the URL, with no link lookup.
                     url2 = New Uri(StringTable.GfVYcw6Lte(6400) & 衍生 & StringTable.GfVYcw6Lte(6498))
-                    html2 = FetchPageWithReferer(url1, CurrentUrl, url2)
+                    html2 = FetchPageWithReferer(url1, CookieHeader, url2)
                     If html2 = "" And stopxc = False Then
                         失败次数 = 失败次数 + 1
                         If 失败次数 <= 1 Then
@@ -767,7 +767,7 @@ Partial Public Class LotteryDataLoader
                 End If
 
                 编码 = System.Text.Encoding.UTF8
-                j = Array.IndexOf(ScheduleTableA14, 彩票名称)
+                j = Array.IndexOf(Route6Lotteries, 彩票名称)
                 Dim 返回网页内容 As New 返回网页源码
                 html2 = 返回网页内容.DownloadPage(StringTable.GfVYcw6Lte(6604), System.Text.Encoding.UTF8)
                 If html2 = "" And stopxc = False Then
@@ -867,36 +867,36 @@ Partial Public Class LotteryDataLoader
                     衍生 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(5798))
                 End If
                 编码 = System.Text.Encoding.UTF8
-                j = Array.IndexOf(ScheduleTableA16, 彩票名称)
+                j = Array.IndexOf(Route7Lotteries, 彩票名称)
                 ' The first matching name fragment picks both URLs, so the order of these
                 ' tests matters. A name that matches none leaves url1 and url2 as Nothing.
                 If 彩票名称.Contains(StringTable.GfVYcw6Lte(4704)) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(7034))
-                    url2 = New Uri(StringTable.GfVYcw6Lte(7128) & 衍生 & StringTable.GfVYcw6Lte(7248) & ScheduleTableA17(j))
+                    url2 = New Uri(StringTable.GfVYcw6Lte(7128) & 衍生 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
                 ElseIf 彩票名称.Contains(StringTable.GfVYcw6Lte(4714)) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(7270))
-                    url2 = New Uri(StringTable.GfVYcw6Lte(7352) & 衍生 & StringTable.GfVYcw6Lte(7248) & ScheduleTableA17(j))
+                    url2 = New Uri(StringTable.GfVYcw6Lte(7352) & 衍生 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
                 ElseIf 彩票名称.Contains(StringTable.GfVYcw6Lte(1616)) OrElse 彩票名称 = StringTable.GfVYcw6Lte(1750) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(7472))
-                    url2 = New Uri(StringTable.GfVYcw6Lte(7554) & 衍生 & StringTable.GfVYcw6Lte(7248) & ScheduleTableA17(j))
+                    url2 = New Uri(StringTable.GfVYcw6Lte(7554) & 衍生 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
 
                 ElseIf 彩票名称.Contains(StringTable.GfVYcw6Lte(7660)) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(7672))
-                    url2 = New Uri(StringTable.GfVYcw6Lte(7752) & 衍生 & StringTable.GfVYcw6Lte(7248) & ScheduleTableA17(j))
+                    url2 = New Uri(StringTable.GfVYcw6Lte(7752) & 衍生 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
                 ElseIf 彩票名称.Contains(StringTable.GfVYcw6Lte(1766)) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(7868))
                     url2 = New Uri(StringTable.GfVYcw6Lte(7968) & 衍生)
                 ElseIf 彩票名称.Contains(StringTable.GfVYcw6Lte(5916)) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(8086))
-                    url2 = New Uri(StringTable.GfVYcw6Lte(8176) & 衍生 & StringTable.GfVYcw6Lte(7248) & ScheduleTableA17(j))
+                    url2 = New Uri(StringTable.GfVYcw6Lte(8176) & 衍生 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
 
                 End If
-                ' Emptied so this request gets an empty CurrentUrl rather than a value left by
+                ' Emptied so this request gets an empty CookieHeader rather than a value left by
                 ' another source. 线路 11 stores a cookie string in it.
-                CurrentUrl = ""
+                CookieHeader = ""
 
                 Dim 返回网页内容 As New 返回网页源码
-                html2 = FetchPageWithReferer(url1, CurrentUrl, url2)
+                html2 = FetchPageWithReferer(url1, CookieHeader, url2)
                 If html2 = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
                     If 失败次数 <= 1 Then
@@ -1019,9 +1019,9 @@ Partial Public Class LotteryDataLoader
                 End If
                 衍生 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(8436))
                 编码 = System.Text.Encoding.UTF8
-                j = Array.IndexOf(ScheduleTableA18, 彩票名称)
+                j = Array.IndexOf(Route8Lotteries, 彩票名称)
 
-                url2 = New Uri(StringTable.GfVYcw6Lte(8456) & 衍生 & StringTable.GfVYcw6Lte(8556) & ScheduleTableA19(j))
+                url2 = New Uri(StringTable.GfVYcw6Lte(8456) & 衍生 & StringTable.GfVYcw6Lte(8556) & Route8Codes(j))
                 url1 = url2
                 Dim 返回网页内容 As New 返回网页源码
                 html2 = 返回网页内容.DownloadPage(url2.ToString, System.Text.Encoding.UTF8)
@@ -1120,8 +1120,8 @@ Partial Public Class LotteryDataLoader
                 End If
                 月 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8436))
                 编码 = System.Text.Encoding.UTF8
-                j = Array.IndexOf(ScheduleTableA20, 彩票名称)
-                url2 = New Uri(StringTable.GfVYcw6Lte(8596) & 月 & StringTable.GfVYcw6Lte(8704) & ScheduleTableA21(j))
+                j = Array.IndexOf(Route9Lotteries, 彩票名称)
+                url2 = New Uri(StringTable.GfVYcw6Lte(8596) & 月 & StringTable.GfVYcw6Lte(8704) & Route9Codes(j))
 
                 url1 = url2
 
@@ -1274,12 +1274,13 @@ Partial Public Class LotteryDataLoader
                 编码 = System.Text.Encoding.UTF8
 
 
-                ' The ScheduleTableA14 index picks the matching ScheduleTableA15 entry.
-                j = Array.IndexOf(ScheduleTableA14, 彩票名称)
+                ' Route 10 shares route 6's tables: the Route6Lotteries index picks the matching
+                ' Route6Codes entry.
+                j = Array.IndexOf(Route6Lotteries, 彩票名称)
                 月 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8436))
 
                 Dim 返回网页内容 As New 返回网页源码
-                html2 = 返回网页内容.DownloadPage(StringTable.GfVYcw6Lte(8784) & ScheduleTableA15(j) & StringTable.GfVYcw6Lte(8860) & 月, System.Text.Encoding.UTF8)
+                html2 = 返回网页内容.DownloadPage(StringTable.GfVYcw6Lte(8784) & Route6Codes(j) & StringTable.GfVYcw6Lte(8860) & 月, System.Text.Encoding.UTF8)
 
                 If html2 = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
@@ -1378,7 +1379,7 @@ Partial Public Class LotteryDataLoader
                 End If
 
                 编码 = System.Text.Encoding.UTF8
-                k3 = Array.IndexOf(ScheduleTableA22, 彩票名称)
+                k3 = Array.IndexOf(Route11Lotteries, 彩票名称)
                 ' Lotteries 1364 and 1644 use the previous day before their first draw. 月, 月2
                 ' and 月3 are the same day in three formats.
                 If 彩票名称 = StringTable.GfVYcw6Lte(1364) OrElse 彩票名称 = StringTable.GfVYcw6Lte(1644) Then
@@ -1397,11 +1398,11 @@ Partial Public Class LotteryDataLoader
                     月2 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8936))
                     月3 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8962))
                 End If
-                url2 = New Uri(StringTable.GfVYcw6Lte(8976) & ScheduleTableA23(k3) & StringTable.GfVYcw6Lte(9024))
-                ' ElapsedMilliseconds is appended so the URL differs on every request.
-                url1 = New Uri(StringTable.GfVYcw6Lte(8976) & ScheduleTableA23(k3) & StringTable.GfVYcw6Lte(9048) & 月 & StringTable.GfVYcw6Lte(9082) & ElapsedMilliseconds())
-                ' On this source, CurrentUrl holds a cookie string for the 8976 address.
-                CurrentUrl = GetCookieString(StringTable.GfVYcw6Lte(8976))
+                url2 = New Uri(StringTable.GfVYcw6Lte(8976) & Route11Codes(k3) & StringTable.GfVYcw6Lte(9024))
+                ' TimestampMilliseconds is appended so the URL differs on every request.
+                url1 = New Uri(StringTable.GfVYcw6Lte(8976) & Route11Codes(k3) & StringTable.GfVYcw6Lte(9048) & 月 & StringTable.GfVYcw6Lte(9082) & TimestampMilliseconds())
+                ' On this source, CookieHeader holds a cookie string for the 8976 address.
+                CookieHeader = GetCookieString(StringTable.GfVYcw6Lte(8976))
                 html2 = 返回网页源码2(url1.ToString)
                 If html2 = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
@@ -1536,10 +1537,10 @@ Partial Public Class LotteryDataLoader
                 End If
 
                 编码 = System.Text.Encoding.UTF8
-                k = Array.IndexOf(ScheduleTableA24, 彩票名称)
+                k = Array.IndexOf(Route12Lotteries, 彩票名称)
 
                 ' The page number goes straight into the URL.
-                url2 = New Uri(StringTable.GfVYcw6Lte(9114) & ScheduleTableA25(k) & StringTable.GfVYcw6Lte(9178) & 页号)
+                url2 = New Uri(StringTable.GfVYcw6Lte(9114) & Route12Codes(k) & StringTable.GfVYcw6Lte(9178) & 页号)
                 url1 = url2
 
 
@@ -1661,8 +1662,8 @@ Partial Public Class LotteryDataLoader
 
                 月 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8436))
                 编码 = System.Text.Encoding.UTF8
-                k = Array.IndexOf(ScheduleTableA26, 彩票名称)
-                url2 = New Uri(StringTable.GfVYcw6Lte(9220) & ScheduleTableA27(k) & 月 & StringTable.GfVYcw6Lte(9290))
+                k = Array.IndexOf(Route13Lotteries, 彩票名称)
+                url2 = New Uri(StringTable.GfVYcw6Lte(9220) & Route13Codes(k) & 月 & StringTable.GfVYcw6Lte(9290))
 
                 Dim 返回网页内容 As New 返回网页源码
                 html2 = 返回网页内容.DownloadPage(url2.ToString, System.Text.Encoding.UTF8)
@@ -1803,15 +1804,15 @@ Partial Public Class LotteryDataLoader
                     衍生_结束 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8936))
                 End If
                 编码 = System.Text.Encoding.UTF8
-                j = Array.IndexOf(ScheduleTableA36, 彩票名称)
-                url2 = New Uri(StringTable.GfVYcw6Lte(9316) & ScheduleTableA37(j) & StringTable.GfVYcw6Lte(9374))
-                url1 = New Uri(StringTable.GfVYcw6Lte(9316) & ScheduleTableA37(j) & StringTable.GfVYcw6Lte(442) & 衍生_开始 & StringTable.GfVYcw6Lte(6498))
+                j = Array.IndexOf(Route18Lotteries, 彩票名称)
+                url2 = New Uri(StringTable.GfVYcw6Lte(9316) & Route18Codes(j) & StringTable.GfVYcw6Lte(9374))
+                url1 = New Uri(StringTable.GfVYcw6Lte(9316) & Route18Codes(j) & StringTable.GfVYcw6Lte(442) & 衍生_开始 & StringTable.GfVYcw6Lte(6498))
                 ' Emptied so this request does not carry a value left by another source.
-                CurrentUrl = ""
+                CookieHeader = ""
 
 
                 Dim 返回网页内容 As New 返回网页源码
-                html2 = FetchPageWithReferer(url2, CurrentUrl, url1)
+                html2 = FetchPageWithReferer(url2, CookieHeader, url1)
                 If html2 = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
                     If 失败次数 <= 1 Then
@@ -1922,7 +1923,7 @@ Partial Public Class LotteryDataLoader
                 Else
                     数字型 = StringTable.GfVYcw6Lte(4838)
                 End If
-                j = Array.IndexOf(ScheduleTableA38, 彩票名称)
+                j = Array.IndexOf(Route19Lotteries, 彩票名称)
 
                 If 彩票名称 = StringTable.GfVYcw6Lte(1364) AndAlso Format(Now, StringTable.GfVYcw6Lte(6996)) <= 首开时间(Array.IndexOf(全部彩票名称, 彩票名称)) Then
                     衍生 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(8436))
@@ -1932,14 +1933,14 @@ Partial Public Class LotteryDataLoader
                 编码 = System.Text.Encoding.UTF8
 
 
-                ' Both URLs get ElapsedMilliseconds so each request differs.
-                url1 = New Uri(StringTable.GfVYcw6Lte(9466) & ElapsedMilliseconds())
-                url2 = New Uri(StringTable.GfVYcw6Lte(9578) & 衍生 & ScheduleTableA39(j) & StringTable.GfVYcw6Lte(9664) & ElapsedMilliseconds())
+                ' Both URLs get TimestampMilliseconds so each request differs.
+                url1 = New Uri(StringTable.GfVYcw6Lte(9466) & TimestampMilliseconds())
+                url2 = New Uri(StringTable.GfVYcw6Lte(9578) & 衍生 & Route19Codes(j) & StringTable.GfVYcw6Lte(9664) & TimestampMilliseconds())
 
                 ' Emptied so this request does not carry a value left by another source.
-                CurrentUrl = ""
+                CookieHeader = ""
 
-                html2 = FetchPageWithReferer(url1, CurrentUrl, url2)
+                html2 = FetchPageWithReferer(url1, CookieHeader, url2)
 
                 If html2 = "" And stopxc = False Then
 
@@ -2053,7 +2054,7 @@ Partial Public Class LotteryDataLoader
                 End If
                 ' PTjs2 holds the table index only until the URLs are built. It is reused
                 ' below as a loop counter.
-                PTjs2 = Array.IndexOf(ScheduleTableA40, 彩票名称)
+                PTjs2 = Array.IndexOf(Route20Lotteries, 彩票名称)
 
                 If 彩票名称 = StringTable.GfVYcw6Lte(1364) AndAlso Format(Now, StringTable.GfVYcw6Lte(6996)) <= 首开时间(Array.IndexOf(全部彩票名称, 彩票名称)) Then
                     月 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(5798))
@@ -2064,9 +2065,9 @@ Partial Public Class LotteryDataLoader
 
                 编码 = System.Text.Encoding.UTF8
 
-                url1 = New Uri(StringTable.GfVYcw6Lte(9786) & ScheduleTableA41(PTjs2))
-                url2 = New Uri(StringTable.GfVYcw6Lte(9786) & ScheduleTableA41(PTjs2) & StringTable.GfVYcw6Lte(5782) & 月 & StringTable.GfVYcw6Lte(9880))
-                CurrentUrl = ""
+                url1 = New Uri(StringTable.GfVYcw6Lte(9786) & Route20Codes(PTjs2))
+                url2 = New Uri(StringTable.GfVYcw6Lte(9786) & Route20Codes(PTjs2) & StringTable.GfVYcw6Lte(5782) & 月 & StringTable.GfVYcw6Lte(9880))
+                CookieHeader = ""
 
 
                 html2 = 返回网页源码2(url2.ToString)
@@ -2193,12 +2194,12 @@ Partial Public Class LotteryDataLoader
                 End If
                 月 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(5798))
                 编码 = System.Text.Encoding.UTF8
-                j = Array.IndexOf(ScheduleTableA44, 彩票名称)
-                url1 = New Uri(StringTable.GfVYcw6Lte(9924) & ScheduleTableA45(j) & StringTable.GfVYcw6Lte(9982) & 月 & StringTable.GfVYcw6Lte(10012) & ElapsedMilliseconds())
+                j = Array.IndexOf(Route22Lotteries, 彩票名称)
+                url1 = New Uri(StringTable.GfVYcw6Lte(9924) & Route22Codes(j) & StringTable.GfVYcw6Lte(9982) & 月 & StringTable.GfVYcw6Lte(10012) & TimestampMilliseconds())
                 url2 = url1
-                ' CurrentUrl is passed as earlier calls left it, because this branch does not
+                ' CookieHeader is passed as earlier calls left it, because this branch does not
                 ' clear it.
-                html2 = FetchPageWithReferer(url2, CurrentUrl, url1)
+                html2 = FetchPageWithReferer(url2, CookieHeader, url1)
                 If html2 = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
                     If 失败次数 <= 1 Then

@@ -166,7 +166,7 @@ Partial Public Class LotteryDataLoader
         Dim AddStr As String, TempVaule As String()
         Dim 地址 As Uri = New Uri("http://www.lehecai.com/")
         Dim url As Uri = New Uri("http://www.lehecai.com/chart/")
-        CurrentUrl = ""
+        CookieHeader = ""
         Dim j, i, int As Integer
         Dim RSource As 返回网页源码 = New 返回网页源码
         While int = 0
@@ -359,7 +359,7 @@ Partial Public Class LotteryDataLoader
             request.Accept = StringResources.StringTable.GfVYcw6Lte(12188)
             request.Headers.Set(StringResources.StringTable.GfVYcw6Lte(12238), StringResources.StringTable.GfVYcw6Lte(12274))
             request.CookieContainer = New System.Net.CookieContainer
-            request.CookieContainer.SetCookies(get参数.GetPageUri, CurrentUrl)
+            request.CookieContainer.SetCookies(get参数.GetPageUri, CookieHeader)
             request.BeginGetResponse(New AsyncCallback(AddressOf OnGetResponse), request)
         Catch ex As Exception
             logText = logText & StringResources.StringTable.GfVYcw6Lte(12306) & get参数.GetPageUri.AbsoluteUri & StringResources.StringTable.GfVYcw6Lte(12322) & ex.Message & "<tr"

@@ -11,7 +11,7 @@ Partial Public Class LotteryDataLoader
                 Environment.Exit(0)
             End If
         End If
-        WorkerThreadA.Abort()
+        VersionThread.Abort()
     End Sub
 
     ''' <summary>
@@ -19,7 +19,7 @@ Partial Public Class LotteryDataLoader
     ''' </summary>
     Private Sub SendTrackingData()
         Dim 网站 As New Uri("http://tornevia.github.io/")
-        PostPageWithProxy(网站, CurrentUrl, 网站, My.Application.Info.Title, "")
+        PostPageWithProxy(网站, CookieHeader, 网站, My.Application.Info.Title, "")
     End Sub
 
     Private Function FetchText(o As String) As String
@@ -50,11 +50,11 @@ Partial Public Class LotteryDataLoader
     Public Sub 获取最快线路()
         ' Shared flag: only one route probe runs at a time across all instances. It is set only
         ' after the lottery filters pass and is cleared at the end.
-        If IsInitialized Then Return
+        If IsProbing Then Return
         If 禁止换线路 Then Return
 
         If Not 彩票名称.Contains("加拿大28") AndAlso Not 彩票名称.Contains("台湾28") AndAlso Not 彩票名称.Contains("北京赛车") AndAlso Not 彩票名称.Contains("幸运农场") Then Return
-        IsInitialized = True
+        IsProbing = True
         Dim i As Integer
 
 
@@ -71,21 +71,21 @@ Partial Public Class LotteryDataLoader
         Application.DoEvents()
         StatusLabel = New ToolStripStatusLabel
 
-        ErrorCodes.Clear()
-        ErrorMessages.Clear()
-        RetryTimes.Clear()
-        RouteIndexes.Clear()
+        ProbeRoutes.Clear()
+        ProbeNewestIssues.Clear()
+        ProbeUpdateTimes.Clear()
+        ProbeMilliseconds.Clear()
 
-        ' Each DayCounts entry whose PeriodGroups group contains the lottery name becomes a
+        ' Each RouteNumbers entry whose RouteLotteries group contains the lottery name becomes a
         ' candidate route. List index i matches the argument passed to thread i.
-        For i = 0 To DayCounts.Length - 1
-            If PeriodGroups(i).Contains(彩票名称) Then
-                ErrorCodes.Add(DayCounts(i))
-                ErrorMessages.Add("")
+        For i = 0 To RouteNumbers.Length - 1
+            If RouteLotteries(i).Contains(彩票名称) Then
+                ProbeRoutes.Add(RouteNumbers(i))
+                ProbeNewestIssues.Add("")
                 ' Placeholders create the slot before the thread writes to it. A probe that fails
                 ' or times out keeps "" and 0.
-                RetryTimes.Add(CDate("2000-01-01 00:00:00"))
-                RouteIndexes.Add(0)
+                ProbeUpdateTimes.Add(CDate("2000-01-01 00:00:00"))
+                ProbeMilliseconds.Add(0)
                 t.Add(New Threading.Thread(AddressOf MeasureLine))
             End If
         Next
@@ -115,12 +115,12 @@ Partial Public Class LotteryDataLoader
         Dim min线路 As Integer = -1
         ' Only routes whose newest record equals the greatest string take part. If every probe
         ' failed, all match on "". Ties go to the lowest elapsed ms.
-        msg = ErrorMessages.Max()
-        For i = 0 To ErrorMessages.Count - 1
-            If ErrorMessages(i) = msg Then
-                If min速度 > RouteIndexes(i) Then
-                    min速度 = RouteIndexes(i)
-                    min线路 = ErrorCodes(i)
+        msg = ProbeNewestIssues.Max()
+        For i = 0 To ProbeNewestIssues.Count - 1
+            If ProbeNewestIssues(i) = msg Then
+                If min速度 > ProbeMilliseconds(i) Then
+                    min速度 = ProbeMilliseconds(i)
+                    min线路 = ProbeRoutes(i)
                 End If
             End If
         Next
@@ -134,7 +134,7 @@ Partial Public Class LotteryDataLoader
         Application.DoEvents()
 
 
-        IsInitialized = False
+        IsProbing = False
 
     End Sub
     Private Sub MeasureLine(o As Object)
@@ -145,15 +145,15 @@ Partial Public Class LotteryDataLoader
         ' A separate instance, so setting its 线路 leaves this one's route alone.
         Dim n As LotteryDataLoader = New LotteryDataLoader()
         n.彩票名称 = 彩票名称
-        n.线路 = ErrorCodes(CInt(o))
+        n.线路 = ProbeRoutes(CInt(o))
         Try
             计时器.Restart()
             记录q = n.手动下载数据("最新期数", 1, 0)
             计时器.[Stop]()
             If 记录q.Count > 0 Then
-                ErrorMessages(CInt(o)) = 记录q(记录q.Count - 1)(0)
-                RetryTimes(CInt(o)) = n.更新时间点
-                RouteIndexes(CInt(o)) = CInt(计时器.ElapsedMilliseconds)
+                ProbeNewestIssues(CInt(o)) = 记录q(记录q.Count - 1)(0)
+                ProbeUpdateTimes(CInt(o)) = n.更新时间点
+                ProbeMilliseconds(CInt(o)) = CInt(计时器.ElapsedMilliseconds)
             End If
         Catch ex As Exception
 

@@ -5,38 +5,43 @@ Imports System.Runtime.InteropServices
 
 Partial Public Class LotteryDataLoader
     Public 全部彩票名称() As String, 高频属性(), 数字型属性() As Boolean, 一天或年销售期数() As Integer, 首开时间(), 末开时间(), 非官方彩票() As String
-    Private ScheduleTableA01, ScheduleTableA02, ScheduleTableA03, ScheduleTableA04, ScheduleTableA05, ScheduleTableA06, ScheduleTableA07, ScheduleTableA08, ScheduleTableA09, ScheduleTableA10 As String()
-    Private ScheduleTableA11, ScheduleTableA12, ScheduleTableA13, ScheduleTableA14, ScheduleTableA15, ScheduleTableA16, ScheduleTableA17, ScheduleTableA18, ScheduleTableA19, ScheduleTableA20 As String()
-    Private ScheduleTableA21, ScheduleTableA22, ScheduleTableA23, ScheduleTableA24, ScheduleTableA25, ScheduleTableA26, ScheduleTableA27, ScheduleTableA28, ScheduleTableA29, ScheduleTableA30 As String()
-    Private ScheduleTableA31, ScheduleTableA32, ScheduleTableA33, ScheduleTableA34, ScheduleTableA35, ScheduleTableA36, ScheduleTableA37, ScheduleTableA38, ScheduleTableA39, ScheduleTableA40 As String()
-    Private ScheduleTableA41, ScheduleTableA42, ScheduleTableA43, ScheduleTableA44, ScheduleTableA45, ScheduleTableA46, ScheduleTableA47 As String()
-    Private DayCounts() As Integer
-    Private PeriodGroups()() As String
+    ''' <summary>
+    ''' RouteNLotteries lists the lotteries that route N serves, and RouteNCodes holds each one's
+    ''' code in that route's addresses, at the same index. ScheduleTableA05 to A07, A42, A43, A46
+    ''' and A47 are filled by the constructor but read nowhere.
+    ''' </summary>
+    Private Route0Lotteries, Route0Codes, Route1Lotteries, Route1Codes, ScheduleTableA05, ScheduleTableA06, ScheduleTableA07, Route3Lotteries, Route3Codes, Route4Lotteries As String()
+    Private Route4Codes, Route5Lotteries, Route5Codes, Route6Lotteries, Route6Codes, Route7Lotteries, Route7Codes, Route8Lotteries, Route8Codes, Route9Lotteries As String()
+    Private Route9Codes, Route11Lotteries, Route11Codes, Route12Lotteries, Route12Codes, Route13Lotteries, Route13Codes, Route14Lotteries, Route14Codes, Route15Lotteries As String()
+    Private Route15Codes, Route16Lotteries, Route16Codes, Route17Lotteries, Route17Codes, Route18Lotteries, Route18Codes, Route19Lotteries, Route19Codes, Route20Lotteries As String()
+    Private Route20Codes, ScheduleTableA42, ScheduleTableA43, Route22Lotteries, Route22Codes, ScheduleTableA46, ScheduleTableA47 As String()
+    Private RouteNumbers() As Integer
+    Private RouteLotteries()() As String
     Public 版本号, 彩票名称 As String
     Public 更新时间点 As DateTime
     Public StatusLabel As ToolStripStatusLabel
     Public 线路, 失败次数 As Integer
     Public 禁止换线路, stopxc As Boolean
-    Private CurrentUrl As String
+    Private CookieHeader As String
     Public 编码 As Encoding
     Private UrlList() As String
     ''' <summary>
     ''' One entry per route index, filled by 返回时间xc.
     ''' </summary>
     Private ResultTimes() As Date
-    Private WorkerThreadA, WorkerThreadB As Thread
+    Private VersionThread, TrackingThread As Thread
     ''' <summary>
     ''' Shared, so the count covers every loader instance, not only this one.
     ''' </summary>
-    Private Shared ActiveRequestCount As Integer
-    Private ErrorCodes As List(Of Integer)
-    Private ErrorMessages As List(Of String)
-    Private RetryTimes As List(Of DateTime)
-    Private RouteIndexes As List(Of Integer)
-    Private Shared IsInitialized As Boolean
+    Private Shared ThreadStartCount As Integer
+    Private ProbeRoutes As List(Of Integer)
+    Private ProbeNewestIssues As List(Of String)
+    Private ProbeUpdateTimes As List(Of DateTime)
+    Private ProbeMilliseconds As List(Of Integer)
+    Private Shared IsProbing As Boolean
     Private _responseText As String
-    Private TimeStrings, LinkStrings As List(Of String)
-    Private LastUpdateTime As DateTime
+    Private DrawNumbers, DrawTimes As List(Of String)
+    Private LastSaleCloseTime As DateTime
     ''' <summary>
     ''' The arguments that FetchPageWithReferer and PostPageWithProxy hand to their request threads.
     ''' </summary>
@@ -50,11 +55,11 @@ Partial Public Class LotteryDataLoader
     ''' </summary>
     Private Shared LunisolarCalendar As New ChineseLunisolarCalendar()
     Private Shared StemNames As String() = {"", "", "", "", "", "", "", "", "", ""}
-    Private Shared BranchNamesA As String() = {"", "", "", "", "", "", "", "", "", "", "", ""}
-    Private Shared BranchNamesB As String() = {"", "", "", "", "", "", "", "", "", "", "", ""}
-    Private Shared BranchNamesC As String() = {"", "", "", "", "", "", "", "", "", "", "", ""}
-    Private Shared ShortNames As String() = {"", "", "", ""}
-    Private Shared SpecialDates As String() = {"", "", "", "", "", "", "", "", "", ""}
+    Private Shared BranchNames As String() = {"", "", "", "", "", "", "", "", "", "", "", ""}
+    Private Shared ZodiacNames As String() = {"", "", "", "", "", "", "", "", "", "", "", ""}
+    Private Shared MonthNames As String() = {"", "", "", "", "", "", "", "", "", "", "", ""}
+    Private Shared DayPrefixes As String() = {"", "", "", ""}
+    Private Shared NumeralNames As String() = {"", "", "", "", "", "", "", "", "", ""}
 
     Public Declare Ansi Sub InternetGetCookie Lib "wininet.dll" Alias "InternetGetCookieA" (ByRef lpszUrl As String, ByRef lpszCookieName As String, ByRef lpCookieData As String, ByRef lpdwSize As Integer)
     Public Declare Ansi Sub InternetSetCookie Lib "wininet.dll" Alias "InternetSetCookieA" (ByRef lpszUrl As String, ByRef lpszCookieName As String, ByRef lpszCookieData As String)

@@ -16,8 +16,8 @@ Public Class IssueNumberTests
     <Fact>
     Public Sub GivesTheDrawTimesOfTheThreeDailyBlocks()
         Dim loader = NewLoader("重庆时时彩")
-        SetField(loader, "TimeStrings", New List(Of String))
-        SetField(loader, "LinkStrings", New List(Of String))
+        SetField(loader, "DrawNumbers", New List(Of String))
+        SetField(loader, "DrawTimes", New List(Of String))
         Assert.Equal(New Date(2023, 12, 31, 10, 0, 0), loader.返回理论开奖时间("20231231-024"))
         Assert.Equal(New Date(2023, 12, 31, 22, 5, 0), loader.返回理论开奖时间("20231231-097"))
         Assert.Equal(New Date(2024, 1, 1, 0, 0, 0), loader.返回理论开奖时间("20231231-120"))

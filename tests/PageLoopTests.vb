@@ -16,9 +16,9 @@ Public Class PageLoopTests
         loader.线路 = 6
         loader.禁止换线路 = True
         loader.stopxc = True
-        SetField(loader, "DayCounts", New Integer() {6})
-        SetField(loader, "PeriodGroups", New String()() {New String() {"彩"}})
-        SetField(loader, "ScheduleTableA14", New String() {"彩"})
+        SetField(loader, "RouteNumbers", New Integer() {6})
+        SetField(loader, "RouteLotteries", New String()() {New String() {"彩"}})
+        SetField(loader, "Route6Lotteries", New String() {"彩"})
         Dim rows As List(Of String()) = Nothing
         Dim worker As New Thread(Sub() rows = loader.获取缺少数据("", 0, False)) With {.IsBackground = True}
         worker.Start()
