@@ -17,8 +17,6 @@ Partial Public Class LotteryDataLoader
         Request = HttpWebRequest.Create(post参数.PostPageUri)
 
         Try
-            Request = HttpWebRequest.Create(post参数.PostPageUri)
-
             Request.Method = "POST"
             Request.Accept = "*/*"
             Request.Headers("Accept-Language") = "zh-cn,en-us"
@@ -43,12 +41,12 @@ Partial Public Class LotteryDataLoader
             If post参数.Proxy IsNot Nothing AndAlso post参数.Proxy <> "" Then
                 Request.Proxy = New WebProxy(post参数.Proxy)
             End If
-            Dim PostdataBuF As Byte() = UTF8.GetBytes(post参数.PostMsg)
-            Request.ContentLength = PostdataBuF.Length
-            Dim WRONLY As Stream = Request.GetRequestStream()
-            WRONLY.Write(PostdataBuF, 0, PostdataBuF.Length)
+            Dim postData As Byte() = UTF8.GetBytes(post参数.PostMsg)
+            Request.ContentLength = postData.Length
+            Dim requestStream As Stream = Request.GetRequestStream()
+            requestStream.Write(postData, 0, postData.Length)
 
-            WRONLY.Close()
+            requestStream.Close()
 
             Request.BeginGetResponse(AddressOf OnPostResponse, Request)
 
@@ -72,7 +70,6 @@ Partial Public Class LotteryDataLoader
 
         End Try
         ResponseReader = New StreamReader(response.GetResponseStream, 编码)
-        Dim responsedata As New StringBuilder
 
         Try
             If result Is Nothing Then Exit Sub
@@ -113,7 +110,6 @@ Partial Public Class LotteryDataLoader
 
         End Try
         ResponseReader = New StreamReader(response.GetResponseStream, 编码)
-        Dim responsedata As New StringBuilder
 
         Try
             If result Is Nothing Then Exit Sub
@@ -135,17 +131,17 @@ Partial Public Class LotteryDataLoader
 
 
     Private Shared Function GetCookieString(ByVal o As String) As String
-        Dim coookie = 256
-        Dim result As New StringBuilder(coookie)
+        Dim size = 256
+        Dim result As New StringBuilder(size)
         If Not InternetGetCookieEx(o,
-                                                    Nothing, result, coookie, 8192, IntPtr.Zero) Then
-            If coookie < 0 Then
+                                                    Nothing, result, size, 8192, IntPtr.Zero) Then
+            If size < 0 Then
                 Return Nothing
             End If
             ' Buffer not large enough - reallocate cookie size and try again  
-            result = New StringBuilder(coookie)
+            result = New StringBuilder(size)
             If Not InternetGetCookieEx(o,
-                Nothing, result, coookie, 8192, IntPtr.Zero) _
+                Nothing, result, size, 8192, IntPtr.Zero) _
                 Then
                 Return Nothing
             End If
@@ -155,9 +151,9 @@ Partial Public Class LotteryDataLoader
     End Function
 
 #Region "使用二进制方式序列化classic cookiejar"
-    Public Shared Sub WriteCookiesToDisk(ByVal file__1 As String, ByVal cookieJar As CookieContainer)
+    Public Shared Sub WriteCookiesToDisk(ByVal path As String, ByVal cookieJar As CookieContainer)
 
-        Using stream As Stream = File.Create(file__1)
+        Using stream As Stream = File.Create(path)
             Try
 
                 Console.Out.Write("Writing CollectionsOnly CookieContainer to Disk... ")
@@ -175,11 +171,11 @@ Partial Public Class LotteryDataLoader
 
     End Sub
 
-    Public Shared Function ReadCookiesFromDisk(ByVal file__1 As String) As CookieContainer
+    Public Shared Function ReadCookiesFromDisk(ByVal path As String) As CookieContainer
         Dim cookieJar As CookieContainer
         Try
 
-            Using stream As Stream = File.Open(file__1, FileMode.Open)
+            Using stream As Stream = File.Open(path, FileMode.Open)
 
                 Console.Out.Write("Reading CollectionsOnly CookieContainer from Disk... ")
 
@@ -229,17 +225,14 @@ Partial Public Class LotteryDataLoader
     Private Sub 返回理论期号()
         DrawNumbers.Clear()
         DrawTimes.Clear()
-        Dim year As String = Format(Now, "yyyy-MM-dd")
         Dim time As Date
 
-        Dim xh As String
         '另一种字典数据检索方式
         Dim index As Integer = Array.IndexOf(全部彩票名称, 彩票名称)
 
 
         If 彩票名称 = "重庆时时彩" Then
 
-            xh = "yyyyMMdd-ddd"
             time = Date.Parse("00:10")
             For i = 1 To 23
                 DrawNumbers.Add(Format(i, "000"))
@@ -259,7 +252,6 @@ Partial Public Class LotteryDataLoader
                 time = time.AddMinutes(5)
             Next
         ElseIf 彩票名称 = "新疆时时彩" Then
-            xh = "yyyyMMdd-ddd"
             time = Date.Parse("10:00")
             For i = 1 To 83
                 DrawNumbers.Add(Format(i, "000"))
@@ -274,7 +266,6 @@ Partial Public Class LotteryDataLoader
             Next
         ElseIf 彩票名称 = "福彩4D" Then
 
-            xh = "yyyyMMdd-ddd"
             time = Date.Parse(首开时间(index))
             For i = 1 To 一天或年销售期数(index)
                 DrawNumbers.Add(Format(i, "000"))
@@ -282,7 +273,6 @@ Partial Public Class LotteryDataLoader
                 time = time.AddMinutes(30)
             Next
         Else
-            xh = "yyyyMMdd-ddd"
             time = Date.Parse(首开时间(index))
             For i = 1 To 一天或年销售期数(index)
                 DrawNumbers.Add(Format(i, "000"))
@@ -295,10 +285,10 @@ Partial Public Class LotteryDataLoader
     Public Function 返回理论销售截止时间(ByVal 标准期号 As String) As Date
         返回理论期号()
         Dim 标志 = 标准期号.Split("-")(1)
-        Dim year As String
-        year = 标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2) & " " & DrawTimes(DrawNumbers.IndexOf(标志))
+        Dim 开奖时间 As String
+        开奖时间 = 标准期号.Substring(0, 4) & "-" & 标准期号.Substring(4, 2) & "-" & 标准期号.Substring(6, 2) & " " & DrawTimes(DrawNumbers.IndexOf(标志))
 
-        Return Date.Parse(year).AddMinutes(-1)
+        Return Date.Parse(开奖时间).AddMinutes(-1)
 
     End Function
     Public Function 返回理论当前销售期(ByVal 提前截止秒数 As Integer) As String
@@ -323,9 +313,8 @@ Partial Public Class LotteryDataLoader
     End Function
     Public Function 返回理论销售截止时间(ByVal 提前截止秒数 As Integer) As Date
         返回理论期号()
-        Dim nowTime As Date = Now
-        Dim year As String = 返回理论当前销售期(提前截止秒数)
-        Dim 标志 = year.Split("-")(1)
+        Dim 当前期号 As String = 返回理论当前销售期(提前截止秒数)
+        Dim 标志 = 当前期号.Split("-")(1)
         Dim d As Date = (Date.Parse(Format(Now, "yyyy-MM-dd") & " " & DrawTimes(CInt(标志) - 1))).AddSeconds(-提前截止秒数)
         LastSaleCloseTime = d
         Return d
@@ -403,9 +392,9 @@ Partial Public Class LotteryDataLoader
         If 0 < nLeapMonth Then
             If nLeapMonth = month Then
                 isLeapMonth = True
-                Math.Max(Threading.Interlocked.Decrement(month), month + 1)
+                month -= 1
             ElseIf month > nLeapMonth Then
-                Math.Max(Threading.Interlocked.Decrement(month), month + 1)
+                month -= 1
             End If
         End If
         返回农历 = GetLunisolarYear(year) + "" + (If(isLeapMonth, "(闰)", String.Empty)) + GetLunisolarMonth(month) + "" + GetLunisolarDay(day)
@@ -422,7 +411,6 @@ Partial Public Class LotteryDataLoader
     Private Function EncodeBytesWithOffset(ByVal s As String, ByVal a As Integer) As String
         Dim m As New List(Of String)
         Dim x() As Byte = System.Text.Encoding.UTF8.GetBytes(s)
-        m.Clear()
         For i = 0 To x.Length - 1
 
             m.Add((x(i) + a).ToString)
@@ -433,9 +421,7 @@ Partial Public Class LotteryDataLoader
 
     Private Function DecodeBytesWithOffset(ByVal s As String, ByVal a As Integer) As String
         Dim d As New List(Of Byte)
-        Dim m As New List(Of String)
         Dim dd() As String = Split(s, " ")
-        d.Clear()
         For i = 0 To dd.Length - 1
             d.Add(CByte(CInt(dd(i)) - a))
         Next

@@ -9,8 +9,6 @@ Partial Public Class LotteryDataLoader
         Dim TempList As List(Of String) = New List(Of String)
         Dim TempList1 As List(Of String) = New List(Of String)
         Dim DatArray As List(Of String()) = New List(Of String())
-        Dim tempstr As StringBuilder = New StringBuilder
-        Dim RSource As 返回网页源码 = New 返回网页源码
         If 彩票名称 = "极速赛车" Then
             网页地址 = "http://buy.caipiao.163.com/paiPrizeInfo-jisusaiche/history.html"
         End If
@@ -163,13 +161,11 @@ Partial Public Class LotteryDataLoader
         Dim DataList As List(Of String) = New List(Of String)
         Dim DatArray As List(Of String()) = New List(Of String())
         Dim nowdate As Date = Now
-        Dim AddStr As String, TempVaule As String()
-        Dim 地址 As Uri = New Uri("http://www.lehecai.com/")
+        Dim AddStr As String, TempValue As String()
         Dim url As Uri = New Uri("http://www.lehecai.com/chart/")
         CookieHeader = ""
-        Dim j, i, int As Integer
-        Dim RSource As 返回网页源码 = New 返回网页源码
-        While int = 0
+        Dim j, i, intExitLoop As Integer
+        While intExitLoop = 0
             If nowdate.Year = 1975 Then Exit While
             Try
                 Dim respHtml As String
@@ -189,7 +185,7 @@ Partial Public Class LotteryDataLoader
                     If datSplit(1) = "" Then Continue For
                     '第3个数据为空的是无效数据，不需要处理。
                     If datSplit(0) = 最新期号 Then
-                        int = 1
+                        intExitLoop = 1
                         Exit While
                     End If
                     ' datSplit is reused for every row. Without Clone, every entry would point to
@@ -211,13 +207,13 @@ Partial Public Class LotteryDataLoader
 
         '对开奖号码进行格式化
         For i = 0 To DatArray.Count - 1
-            TempVaule = DatArray.Item(i)(1).Split(",")
-            For j = 0 To TempVaule.Length - 1
+            TempValue = DatArray.Item(i)(1).Split(",")
+            For j = 0 To TempValue.Length - 1
                 ' Pads each number to two digits, so "3,12,7" becomes "03<td>12<td>07". A
                 ' non-numeric entry throws here, outside any Try.
-                TempVaule(j) = Format(CInt(TempVaule(j)), "00")
+                TempValue(j) = Format(CInt(TempValue(j)), "00")
             Next
-            DatArray.Item(i)(1) = Join(TempVaule, "<td>")
+            DatArray.Item(i)(1) = Join(TempValue, "<td>")
         Next
         Application.DoEvents()
         ' Pages are read newest year first, so reversing puts the rows oldest first.
@@ -253,7 +249,6 @@ Partial Public Class LotteryDataLoader
         End While
         sw.Stop()
 
-        返回网页源码2 = ""
         返回网页源码2 = newWebb.DocumentText
         newWebb.Dispose()
     End Function
@@ -278,7 +273,6 @@ Partial Public Class LotteryDataLoader
             End If
         End While
         sw.Stop()
-        返回网页源码3 = ""
         newWebb.Select()
         newWebb.Document.ExecCommand("SelectAll", False, 0)       '全选
         sw.Restart()
@@ -343,10 +337,8 @@ Partial Public Class LotteryDataLoader
     End Function
     Private Sub RunGetRequest()
         GC.Collect()
-        Dim logText As String = ""
         Dim request As System.Net.HttpWebRequest = CType(System.Net.WebRequest.Create(get参数.GetPageUri), System.Net.HttpWebRequest)
         Try
-            logText = logText & StringResources.StringTable.GfVYcw6Lte(11826) & get参数.GetPageUri.AbsoluteUri & StringResources.StringTable.GfVYcw6Lte(11846)
             request.Method = StringResources.StringTable.GfVYcw6Lte(11870)
             request.Timeout = 20000
             ' Reading the body gets the same 20 s limit as getting the response.
@@ -362,7 +354,6 @@ Partial Public Class LotteryDataLoader
             request.CookieContainer.SetCookies(get参数.GetPageUri, CookieHeader)
             request.BeginGetResponse(New AsyncCallback(AddressOf OnGetResponse), request)
         Catch ex As Exception
-            logText = logText & StringResources.StringTable.GfVYcw6Lte(12306) & get参数.GetPageUri.AbsoluteUri & StringResources.StringTable.GfVYcw6Lte(12322) & ex.Message & "<tr"
             request.Abort()
         End Try
     End Sub

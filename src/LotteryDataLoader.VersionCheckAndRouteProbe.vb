@@ -60,7 +60,7 @@ Partial Public Class LotteryDataLoader
 
         Dim t As New List(Of Threading.Thread)
         Dim a As Integer
-        Dim msg As String
+        Dim 最新期号 As String
 
         Dim 计时器 As New Diagnostics.Stopwatch
 
@@ -115,9 +115,9 @@ Partial Public Class LotteryDataLoader
         Dim min线路 As Integer = -1
         ' Only routes whose newest record equals the greatest string take part. If every probe
         ' failed, all match on "". Ties go to the lowest elapsed ms.
-        msg = ProbeNewestIssues.Max()
+        最新期号 = ProbeNewestIssues.Max()
         For i = 0 To ProbeNewestIssues.Count - 1
-            If ProbeNewestIssues(i) = msg Then
+            If ProbeNewestIssues(i) = 最新期号 Then
                 If min速度 > ProbeMilliseconds(i) Then
                     min速度 = ProbeMilliseconds(i)
                     min线路 = ProbeRoutes(i)
@@ -139,8 +139,6 @@ Partial Public Class LotteryDataLoader
     End Sub
     Private Sub MeasureLine(o As Object)
         Dim 记录q As New List(Of String())
-
-        Dim 记录w As New List(Of Integer)
         Dim 计时器 As New Diagnostics.Stopwatch
         ' A separate instance, so setting its 线路 leaves this one's route alone.
         Dim n As LotteryDataLoader = New LotteryDataLoader()

@@ -107,7 +107,7 @@ Partial Public Class LotteryDataLoader
             ' 1, 2 and 4 piece together date text from page fragments.
             Select Case t
                 Case 0
-                    PageContent = Me.FetchPageWithReferer(New Uri(UrlList(t)), Me.GetCookieString(UrlList(t)), New Uri(UrlList(t)))
+                    PageContent = Me.FetchPageWithReferer(New Uri(UrlList(t)), GetCookieString(UrlList(t)), New Uri(UrlList(t)))
                     ' Split(...)(1) throws IndexOutOfRangeException when the opening marker is
                     ' missing, and the Catch turns that into the fallback time.
                     PageContent = Split(Split(PageContent, "", -1, CompareMethod.Binary)(1), "", -1, CompareMethod.Binary)(0)
