@@ -17,30 +17,24 @@ Partial Public Class LotteryDataLoader
         ' this loop too: it sets 线路 to 3 and the next pass takes the 线路 3 branch.
         Do
             If 线路 = 0 Then
-                Dim url1 As Uri, url2 As Uri, html1, html2, 号码 As String
-                Dim 数组(), 数组2(), 数组3()() As String
+                Dim url1 As Uri, url2 As Uri, html1 As String
+                Dim 数组() As String
                 Dim numofp, i, j As Integer
                 Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s2, s3 As String
-                Dim sb As New StringBuilder
-                Dim 数组4(), 数组5() As String
-                Dim runcho As 返回网页源码
-                Dim td As String() = {StringTable.GfVYcw6Lte(4812), StringTable.GfVYcw6Lte(4820)}
-                Dim tds() As String = td
-                Dim lj1, lj2 As String
+                Dim s2, s3 As String
+                Dim 网页获取 As 返回网页源码
+                Dim 数字型 As String
                 html1 = ""
-                html2 = ""
                 lst = New List(Of String)
                 lst2 = New List(Of String())
                 ' 数字型属性 only selects one of two StringTable strings (4828 or 4838), used as a
-                ' two-way flag. The ElseIf tests further down assume lj1 holds exactly one of
+                ' two-way flag. The ElseIf tests further down assume 数字型 holds exactly one of
                 ' them. Lotteries flagged here get their numbers run together; the others get
                 ' them joined by the 480 separator.
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
-                    lj1 = StringTable.GfVYcw6Lte(4828)
+                    数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
-                    lj1 = StringTable.GfVYcw6Lte(4838)
+                    数字型 = StringTable.GfVYcw6Lte(4838)
                 End If
                 numofp = 页号
                 ' Inside the window set by the two StringTable times, page 1 is requested as
@@ -66,8 +60,8 @@ Partial Public Class LotteryDataLoader
                     url1 = New Uri(StringTable.GfVYcw6Lte(4876) & Route0Codes(j) & StringTable.GfVYcw6Lte(4988) & -(numofp - 1))
                 End If
                 url2 = New Uri(StringTable.GfVYcw6Lte(4876) & Route0Codes(j))
-                runcho = New 返回网页源码
-                html1 = runcho.DownloadPage(url1.ToString, System.Text.Encoding.UTF8)
+                网页获取 = New 返回网页源码
+                html1 = 网页获取.DownloadPage(url1.ToString, System.Text.Encoding.UTF8)
                 ' Empty text means the download failed. Once the retry is used up, or when
                 ' stopxc is True, parsing goes on with the empty text. Nothing lies between
                 ' the markers, so page 1 throws on lst2(0) and later pages return no rows.
@@ -113,7 +107,7 @@ Partial Public Class LotteryDataLoader
                             lst2(i)(1) = Join(数组, StringTable.GfVYcw6Lte(436))
                         End If
                         lst2(i)(2) = Split(s2, StringTable.GfVYcw6Lte(5062))(1)
-                        If lj1 = StringTable.GfVYcw6Lte(4828) Then
+                        If 数字型 = StringTable.GfVYcw6Lte(4828) Then
                             Select Case 彩票名称
                                 Case StringTable.GfVYcw6Lte(1322), StringTable.GfVYcw6Lte(1336), StringTable.GfVYcw6Lte(1350), StringTable.GfVYcw6Lte(1364)
                                     ' Insert at index 8 needs an issue of at least eight
@@ -125,7 +119,7 @@ Partial Public Class LotteryDataLoader
                                     lst2(i)(0) = lst2(i)(0).Insert(8, StringTable.GfVYcw6Lte(5074))
                             End Select
                             lst2(i)(1) = lst2(i)(1).Replace(StringTable.GfVYcw6Lte(436), "")
-                        ElseIf lj1 = StringTable.GfVYcw6Lte(4838) Then
+                        ElseIf 数字型 = StringTable.GfVYcw6Lte(4838) Then
                             Select Case 彩票名称
                                 Case StringTable.GfVYcw6Lte(1406), StringTable.GfVYcw6Lte(1454), StringTable.GfVYcw6Lte(1438), StringTable.GfVYcw6Lte(1422)
                                     lst2(i)(0) = lst2(i)(0).Insert(8, StringTable.GfVYcw6Lte(5074))
@@ -172,17 +166,15 @@ Partial Public Class LotteryDataLoader
             ElseIf 线路 = 1 Then
                 ' The page number goes straight into the URL, and the page encoding comes from
                 ' the 4268 name instead of UTF-8.
-                Dim url1 As Uri, url2 As Uri, html1, html2, 号码 As String
-                Dim 数字型, 数组, 月 As String
-                Dim 数组2(), 数组3()() As String
-                Dim numofp, i, j As Integer
+                Dim url1 As Uri, url2 As Uri, html1 As String
+                Dim 数字型 As String
+                Dim 数组2() As String
+                Dim i, j As Integer
                 Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s2, s3 As String
-                Dim 数组4()(), 数组5() As String
-                Dim runcho As 返回网页源码
+                Dim s As String
+                Dim 数组4()() As String
+                Dim 网页获取 As 返回网页源码
                 html1 = ""
-                html2 = ""
                 lst = New List(Of String)
                 lst2 = New List(Of String())
                 数组4 = New String()() {}
@@ -197,8 +189,8 @@ Partial Public Class LotteryDataLoader
                 i = Array.IndexOf(Route1Lotteries, 彩票名称)
                 url1 = New Uri(StringTable.GfVYcw6Lte(5140) & Route1Codes(i) & StringTable.GfVYcw6Lte(5204) & 页号)
                 url2 = New Uri(StringTable.GfVYcw6Lte(5140) & Route1Codes(i) & StringTable.GfVYcw6Lte(5244))
-                runcho = New 返回网页源码
-                html1 = runcho.DownloadPage(url1.ToString, System.Text.Encoding.GetEncoding(StringTable.GfVYcw6Lte(4268)))
+                网页获取 = New 返回网页源码
+                html1 = 网页获取.DownloadPage(url1.ToString, System.Text.Encoding.GetEncoding(StringTable.GfVYcw6Lte(4268)))
                 If html1 = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
                     If 失败次数 <= 1 Then
@@ -304,23 +296,21 @@ Partial Public Class LotteryDataLoader
             ElseIf 线路 = 4 Then
                 ' Joins two sources. A fixed page gives two-cell rows {issue, numbers}, and a
                 ' second page adds one more row. 页号 is not used and 更新时间点 is not set here.
-                Dim html, html1, rjsp, 号码 As String
+                Dim html As String
                 Dim url1, url2 As Uri
-                Dim 数组(), 数组4() As String
+                Dim 数组() As String
                 Dim 数组0()() As String
                 Dim i As Integer
                 Dim lst As List(Of String)
                 html = ""
-                rjsp = ""
                 lst = New List(Of String)
                 数组0 = New String()() {}
                 数组 = New String() {}
                 编码 = System.Text.Encoding.GetEncoding(StringTable.GfVYcw6Lte(4268))
                 url2 = New Uri(StringTable.GfVYcw6Lte(5326))
                 url1 = New Uri(StringTable.GfVYcw6Lte(5326))
-                html1 = ""
-                rjsp = FetchPageWithReferer(url2, CookieHeader, url2)
-                If rjsp = "" And stopxc = False Then
+                html = FetchPageWithReferer(url2, CookieHeader, url2)
+                If html = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
                     If 失败次数 <= 1 Then
                         Continue Do
@@ -329,9 +319,9 @@ Partial Public Class LotteryDataLoader
                 Try
                     ' Both cuts need their markers. A missing start marker makes (1) throw,
                     ' and the Catch returns an empty array.
-                    rjsp = Split(rjsp, StringTable.GfVYcw6Lte(5448))(1)
-                    rjsp = Split(rjsp, StringTable.GfVYcw6Lte(5494))(0)
-                    lst = Split(rjsp, StringTable.GfVYcw6Lte(5522)).ToList
+                    html = Split(html, StringTable.GfVYcw6Lte(5448))(1)
+                    html = Split(html, StringTable.GfVYcw6Lte(5494))(0)
+                    lst = Split(html, StringTable.GfVYcw6Lte(5522)).ToList
                     ' The piece before the first 5522 separator does not hold a row.
                     lst.RemoveAt(0)
                     ReDim 数组0(lst.Count - 1)
@@ -351,10 +341,10 @@ Partial Public Class LotteryDataLoader
                 End Try
                 url2 = New Uri(StringTable.GfVYcw6Lte(5532))
                 Dim 返回网页内容 As New 返回网页源码
-                rjsp = 返回网页内容.DownloadPage(url2.ToString, System.Text.Encoding.UTF8)
+                html = 返回网页内容.DownloadPage(url2.ToString, System.Text.Encoding.UTF8)
                 ' An empty page counts a failure like the first one. Continue Do reruns the
                 ' whole branch, first page included, while the counter is at most 1.
-                If rjsp = "" And stopxc = False Then
+                If html = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
                     If 失败次数 <= 1 Then
                         Continue Do
@@ -363,16 +353,16 @@ Partial Public Class LotteryDataLoader
                 Try
                     ' Uses the fourth piece (index 3) after 5582. Fewer than three markers
                     ' throw into the Catch.
-                    rjsp = Split(rjsp, StringTable.GfVYcw6Lte(5582))(3)
-                    rjsp = Split(rjsp, StringTable.GfVYcw6Lte(4704))(1)
-                    rjsp = Split(rjsp, StringTable.GfVYcw6Lte(5594))(0)
+                    html = Split(html, StringTable.GfVYcw6Lte(5582))(3)
+                    html = Split(html, StringTable.GfVYcw6Lte(4704))(1)
+                    html = Split(html, StringTable.GfVYcw6Lte(5594))(0)
                     ' Grows the outer array by one slot. The new slot starts as Nothing and
                     ' gets a two-cell row on the next line.
                     ReDim Preserve 数组0(数组0.Length)
                     ReDim 数组0(数组0.Length - 1)(1)
-                    数组0(数组0.Length - 1)(0) = Split(Split(rjsp, StringTable.GfVYcw6Lte(5118))(1), StringTable.GfVYcw6Lte(5320))(0)
+                    数组0(数组0.Length - 1)(0) = Split(Split(html, StringTable.GfVYcw6Lte(5118))(1), StringTable.GfVYcw6Lte(5320))(0)
                     数组0(数组0.Length - 1)(0) = 数组0(数组0.Length - 1)(0).Insert(8, StringTable.GfVYcw6Lte(5074))
-                    数组 = rjsp.Split({StringTable.GfVYcw6Lte(5068), StringTable.GfVYcw6Lte(5062)}, StringSplitOptions.RemoveEmptyEntries)
+                    数组 = html.Split({StringTable.GfVYcw6Lte(5068), StringTable.GfVYcw6Lte(5062)}, StringSplitOptions.RemoveEmptyEntries)
                     数组 = FilterNumericItems(数组)
                     数组0(数组0.Length - 1)(1) = Join(数组, "")
                     ' If the added row repeats the issue of the previous last row, the array
@@ -393,26 +383,18 @@ Partial Public Class LotteryDataLoader
             ElseIf 线路 = 3 Then
                 ' Reads by date. Page 1 fetches today's page, and each later page fetches one
                 ' earlier day.
-                Dim url1 As Uri, url2 As Uri, html1, html2, 号码 As String
-                Dim 包含, 数组, 衍生, 月, 数字型 As String
-                Dim 数组4(), 数组2(), 数组3()() As String
+                Dim url1 As Uri, html1, 号码 As String
+                Dim 数组, 日期, 数字型 As String
+                Dim 数组2(), 数组3()() As String
                 Dim 数组1() As String
-                Dim numofp, i, j As Integer
+                Dim i, j As Integer
                 Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
                 Dim s, s2, s3 As String
-                Dim sb As StringBuilder
-                Dim 数组5() As String
-                Dim runcho As 返回网页源码
-                Dim td As String() = {StringTable.GfVYcw6Lte(4812), StringTable.GfVYcw6Lte(4820)}
-                Dim tds() As String = td
                 html1 = ""
-                html2 = ""
                 lst = New List(Of String)
                 数组3 = New String()() {}
                 数组1 = New String() {}
                 lst2 = New List(Of String())
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
@@ -513,9 +495,9 @@ Partial Public Class LotteryDataLoader
                     Loop
                 Else
 
-                    衍生 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(5798))
+                    日期 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(5798))
                     ' The day is 页号 - 1 days back: 页号 2 is yesterday and 页号 3 is two days ago.
-                    url1 = New Uri(StringTable.GfVYcw6Lte(5924) & Route3Codes(j) & StringTable.GfVYcw6Lte(6008) & 衍生)
+                    url1 = New Uri(StringTable.GfVYcw6Lte(5924) & Route3Codes(j) & StringTable.GfVYcw6Lte(6008) & 日期)
                     html1 = FetchPageWithReferer(url1, CookieHeader, url1)
                     If html1 = "" And stopxc = False Then
                         失败次数 = 失败次数 + 1
@@ -552,12 +534,12 @@ Partial Public Class LotteryDataLoader
                                 数组3(i)(1) = 数组3(i)(1).Replace(StringTable.GfVYcw6Lte(436), "")
                             ElseIf 数字型 = StringTable.GfVYcw6Lte(4838) Then
                                 ' Lottery 1438 keeps the eight-character form. The others get
-                                ' the first two characters of 衍生 in front and the separator
+                                ' the first two characters of 日期 in front and the separator
                                 ' after the sixth character, which again puts it at index 8.
                                 If 彩票名称 = StringTable.GfVYcw6Lte(1438) Then
                                     数组3(i)(0) = 数组3(i)(0).Insert(8, StringTable.GfVYcw6Lte(5074))
                                 Else
-                                    数组3(i)(0) = 衍生.Substring(0, 2) & 数组3(i)(0).Insert(6, StringTable.GfVYcw6Lte(5074))
+                                    数组3(i)(0) = 日期.Substring(0, 2) & 数组3(i)(0).Insert(6, StringTable.GfVYcw6Lte(5074))
                                 End If
                                 数组3(i)(1) = 数组3(i)(1).Replace(StringTable.GfVYcw6Lte(436), StringTable.GfVYcw6Lte(480))
                             End If
@@ -583,24 +565,18 @@ Partial Public Class LotteryDataLoader
             ElseIf 线路 = 5 Then
                 ' Reads by date, with the day chosen against the lottery's first-draw time in
                 ' 首开时间.
-                Dim url1 As Uri, url2 As Uri, html1, html2, 号码 As String
-                Dim 包含, 数组, 衍生, 月, 数字型 As String
-                Dim 数组4(), 数组2(), 数组3()() As String
+                Dim url1 As Uri, url2 As Uri, html2 As String
+                Dim 日期, 数字型 As String
+                Dim 数组4(), 数组3()() As String
                 Dim 数组1() As String
-                Dim numofp, i, j As Integer
-                Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s2, s3 As String
-                Dim sb As StringBuilder
+                Dim i, j As Integer
+                Dim lst As List(Of String)
                 Dim 数组5() As String
-                Dim runcho As 返回网页源码
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
                 数组3 = New String()() {}
                 数组1 = New String() {}
                 数组5 = New String() {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
@@ -611,11 +587,11 @@ Partial Public Class LotteryDataLoader
                 ' Before the first draw, page 1 means yesterday (-页号); after it, page 1 means
                 ' today (1 - 页号).
                 If Format(Now, StringTable.GfVYcw6Lte(6062)) <= 首开时间(Array.IndexOf(全部彩票名称, 彩票名称)) Then
-                    衍生 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(5798))
+                    日期 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(5798))
                 Else
-                    衍生 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(5798))
+                    日期 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(5798))
                 End If
-                数组1 = 衍生.Split("-")
+                数组1 = 日期.Split("-")
                 编码 = System.Text.Encoding.GetEncoding(StringTable.GfVYcw6Lte(4268))
                 j = Array.IndexOf(Route5Lotteries, 彩票名称)
                 url1 = New Uri(StringTable.GfVYcw6Lte(6076))
@@ -656,8 +632,8 @@ Partial Public Class LotteryDataLoader
                         失败次数 = 失败次数 + 1
                     Loop While 失败次数 <= 1
                 Else
-                    ' Later pages put 衍生 straight into the URL, with no link lookup.
-                    url2 = New Uri(StringTable.GfVYcw6Lte(6400) & 衍生 & StringTable.GfVYcw6Lte(6498))
+                    ' Later pages put 日期 straight into the URL, with no link lookup.
+                    url2 = New Uri(StringTable.GfVYcw6Lte(6400) & 日期 & StringTable.GfVYcw6Lte(6498))
                     html2 = FetchPageWithReferer(url1, CookieHeader, url2)
                     If html2 = "" And stopxc = False Then
                         失败次数 = 失败次数 + 1
@@ -693,10 +669,10 @@ Partial Public Class LotteryDataLoader
                         ElseIf 数字型 = StringTable.GfVYcw6Lte(4838) Then
                             数组3(i)(0) = 期号转标准(StringTable.GfVYcw6Lte(6562), 数组4(1))
                             ' When cell 3 contains 6582, cell 2 is a time of day (prefixed
-                            ' with 衍生) and cell 3 holds the numbers. Otherwise cell 2 holds
+                            ' with 日期) and cell 3 holds the numbers. Otherwise cell 2 holds
                             ' the numbers and the time stays empty.
                             If 数组4(3).Contains(StringTable.GfVYcw6Lte(6582)) = True Then
-                                数组3(i)(2) = 衍生 & StringTable.GfVYcw6Lte(480) & 数组4(2)
+                                数组3(i)(2) = 日期 & StringTable.GfVYcw6Lte(480) & 数组4(2)
                                 数组5 = 数组4(3).Split({StringTable.GfVYcw6Lte(6592), StringTable.GfVYcw6Lte(5244)}, StringSplitOptions.RemoveEmptyEntries)
                                 数组5 = FilterNumericItems(数组5)
                                 数组3(i)(1) = Join(数组5, StringTable.GfVYcw6Lte(480))
@@ -739,31 +715,23 @@ Partial Public Class LotteryDataLoader
 
                 ' Always downloads the same StringTable URL. 页号 only decides whether 更新时间点 is
                 ' set.
-                Dim url1 As Uri
 
-                Dim html1, html2, 号码 As String
-                Dim package As String
-                Dim 包含 As String
-                Dim numofp, i, j As Integer
+                Dim html2 As String
+                Dim 数字型 As String
+                Dim i, j As Integer
                 Dim lst As List(Of String)
                 Dim lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s3, s4 As String
+                Dim s As String
                 Dim s2() As String
-                Dim sb As StringBuilder
-                Dim 数组2() As String
-                Dim runcho As 返回网页源码
 
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
                 lst2 = New List(Of String())
                 s2 = New String(2) {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
-                    包含 = StringTable.GfVYcw6Lte(4828)
+                    数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
-                    包含 = StringTable.GfVYcw6Lte(4838)
+                    数字型 = StringTable.GfVYcw6Lte(4838)
                 End If
 
                 编码 = System.Text.Encoding.UTF8
@@ -799,8 +767,8 @@ Partial Public Class LotteryDataLoader
                     For i = lst2.Count - 1 To 0 Step -1
                         ' Flagged lotteries keep their numbers exactly as received. The others
                         ' have 436 replaced with 480.
-                        If 包含 = StringTable.GfVYcw6Lte(4828) Then
-                        ElseIf 包含 = StringTable.GfVYcw6Lte(4838) Then
+                        If 数字型 = StringTable.GfVYcw6Lte(4828) Then
+                        ElseIf 数字型 = StringTable.GfVYcw6Lte(4838) Then
                             lst2(i)(1) = lst2(i)(1).Replace(StringTable.GfVYcw6Lte(436), StringTable.GfVYcw6Lte(480))
                         End If
                     Next
@@ -828,18 +796,13 @@ Partial Public Class LotteryDataLoader
             ElseIf 线路 = 7 OrElse 线路 = 14 OrElse 线路 = 15 OrElse 线路 = 16 OrElse 线路 = 17 Then
                 ' Shared by 线路 7, 14, 15, 16 and 17, which differ only in the addb segment
                 ' picked by k2.
-                Dim url1 As Uri, url2 As Uri, html1, html2, 号码 As String
-                Dim 数字型, 衍生 As String
+                Dim url1 As Uri, url2 As Uri, html2 As String
+                Dim 数字型, 日期 As String
                 Dim 数组 As String()
-                Dim 数组2(), 数组3()() As String
-                Dim numofp, i, j, k As Integer
+                Dim i, j, k As Integer
                 Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s3 As String
+                Dim s As String
                 Dim s2() As String
-                Dim sb As StringBuilder
-                Dim 数组4(), 数组5() As String
-                Dim runcho As 返回网页源码
                 Dim addb As String() = {StringTable.GfVYcw6Lte(6906), StringTable.GfVYcw6Lte(6924), StringTable.GfVYcw6Lte(6942), StringTable.GfVYcw6Lte(6960), StringTable.GfVYcw6Lte(6978)}
                 ' addb is reversed before the lookup, so position k2 in addbc maps to the
                 ' opposite end of the list as written. 线路 7 (k2 = 0) takes the last listed
@@ -848,12 +811,10 @@ Partial Public Class LotteryDataLoader
                 Array.Reverse(addb)
                 Dim addbc() As Integer = {7, 14, 15, 16, 17}
                 Dim k2 As Integer = Array.IndexOf(addbc, 线路)
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
                 lst2 = New List(Of String())
                 s2 = New String(2) {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
@@ -862,9 +823,9 @@ Partial Public Class LotteryDataLoader
                 ' Only lottery 1364 falls back to the previous day before its first draw. The
                 ' rest use 1 - 页号 days, so their page 1 is today.
                 If 彩票名称 = StringTable.GfVYcw6Lte(1364) AndAlso Format(Now, StringTable.GfVYcw6Lte(6996)) <= 首开时间(Array.IndexOf(全部彩票名称, 彩票名称)) Then
-                    衍生 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(5798))
+                    日期 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(5798))
                 Else
-                    衍生 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(5798))
+                    日期 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(5798))
                 End If
                 编码 = System.Text.Encoding.UTF8
                 j = Array.IndexOf(Route7Lotteries, 彩票名称)
@@ -872,30 +833,29 @@ Partial Public Class LotteryDataLoader
                 ' tests matters. A name that matches none leaves url1 and url2 as Nothing.
                 If 彩票名称.Contains(StringTable.GfVYcw6Lte(4704)) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(7034))
-                    url2 = New Uri(StringTable.GfVYcw6Lte(7128) & 衍生 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
+                    url2 = New Uri(StringTable.GfVYcw6Lte(7128) & 日期 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
                 ElseIf 彩票名称.Contains(StringTable.GfVYcw6Lte(4714)) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(7270))
-                    url2 = New Uri(StringTable.GfVYcw6Lte(7352) & 衍生 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
+                    url2 = New Uri(StringTable.GfVYcw6Lte(7352) & 日期 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
                 ElseIf 彩票名称.Contains(StringTable.GfVYcw6Lte(1616)) OrElse 彩票名称 = StringTable.GfVYcw6Lte(1750) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(7472))
-                    url2 = New Uri(StringTable.GfVYcw6Lte(7554) & 衍生 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
+                    url2 = New Uri(StringTable.GfVYcw6Lte(7554) & 日期 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
 
                 ElseIf 彩票名称.Contains(StringTable.GfVYcw6Lte(7660)) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(7672))
-                    url2 = New Uri(StringTable.GfVYcw6Lte(7752) & 衍生 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
+                    url2 = New Uri(StringTable.GfVYcw6Lte(7752) & 日期 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
                 ElseIf 彩票名称.Contains(StringTable.GfVYcw6Lte(1766)) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(7868))
-                    url2 = New Uri(StringTable.GfVYcw6Lte(7968) & 衍生)
+                    url2 = New Uri(StringTable.GfVYcw6Lte(7968) & 日期)
                 ElseIf 彩票名称.Contains(StringTable.GfVYcw6Lte(5916)) Then
                     url1 = New Uri(StringTable.GfVYcw6Lte(7016) & addb(k2) & StringTable.GfVYcw6Lte(8086))
-                    url2 = New Uri(StringTable.GfVYcw6Lte(8176) & 衍生 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
+                    url2 = New Uri(StringTable.GfVYcw6Lte(8176) & 日期 & StringTable.GfVYcw6Lte(7248) & Route7Codes(j))
 
                 End If
                 ' Emptied so this request gets an empty CookieHeader rather than a value left by
                 ' another source. 线路 11 stores a cookie string in it.
                 CookieHeader = ""
 
-                Dim 返回网页内容 As New 返回网页源码
                 html2 = FetchPageWithReferer(url1, CookieHeader, url2)
                 If html2 = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
@@ -929,16 +889,16 @@ Partial Public Class LotteryDataLoader
                                 Case StringTable.GfVYcw6Lte(1364)
                                     lst2(i)(0) = lst2(i)(0).Insert(8, StringTable.GfVYcw6Lte(5074))
                                 Case StringTable.GfVYcw6Lte(1560)
-                                    ' Lottery 1560 gets the first two characters of 衍生 in
+                                    ' Lottery 1560 gets the first two characters of 日期 in
                                     ' front and the separator after the sixth character.
-                                    lst2(i)(0) = 衍生.Substring(0, 2) & lst2(i)(0).Insert(6, StringTable.GfVYcw6Lte(442))
+                                    lst2(i)(0) = 日期.Substring(0, 2) & lst2(i)(0).Insert(6, StringTable.GfVYcw6Lte(442))
                             End Select
                             lst2(i)(1) = lst2(i)(1).Replace(StringTable.GfVYcw6Lte(436), "")
 
                         ElseIf 数字型 = StringTable.GfVYcw6Lte(4838) Then
                             Select Case 彩票名称
                                 Case StringTable.GfVYcw6Lte(1406)
-                                    lst2(i)(0) = 衍生.Substring(0, 2) & lst2(i)(0).Insert(6, StringTable.GfVYcw6Lte(5074))
+                                    lst2(i)(0) = 日期.Substring(0, 2) & lst2(i)(0).Insert(6, StringTable.GfVYcw6Lte(5074))
                                 Case StringTable.GfVYcw6Lte(1438), StringTable.GfVYcw6Lte(1686), StringTable.GfVYcw6Lte(1656), StringTable.GfVYcw6Lte(1422)
                                     lst2(i)(0) = lst2(i)(0).Insert(8, StringTable.GfVYcw6Lte(5074))
 
@@ -990,39 +950,30 @@ Partial Public Class LotteryDataLoader
             ElseIf 线路 = 8 Then
                 ' Fetches a list by date where page 1 is one day back (Now.AddDays(-页号)). 页号 1
                 ' is yesterday and 页号 2 is two days ago. Rows have two cells and no time.
-                Dim url1, url2 As Uri
-                Dim html1, html2, 号码 As String
-                Dim 数字型, 衍生 As String
+                Dim url2 As Uri
+                Dim html2 As String
+                Dim 数字型, 日期 As String
                 Dim 数组, 数组5 As String()
-                Dim 数组2(), 数组3() As String
                 Dim 数组4 As List(Of String())
-                Dim numofp, i, j, k As Integer
+                Dim i, j, k As Integer
                 Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s3 As String
                 Dim s2() As String
-                Dim sb As StringBuilder
-                Dim 数组0 As String() = {StringTable.GfVYcw6Lte(4812), StringTable.GfVYcw6Lte(4820)}
-                Dim 数组1() As String = 数组0
 
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
                 lst2 = New List(Of String())
                 数组4 = New List(Of String())
                 s2 = New String(2) {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
                     数字型 = StringTable.GfVYcw6Lte(4838)
                 End If
-                衍生 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(8436))
+                日期 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(8436))
                 编码 = System.Text.Encoding.UTF8
                 j = Array.IndexOf(Route8Lotteries, 彩票名称)
 
-                url2 = New Uri(StringTable.GfVYcw6Lte(8456) & 衍生 & StringTable.GfVYcw6Lte(8556) & Route8Codes(j))
-                url1 = url2
+                url2 = New Uri(StringTable.GfVYcw6Lte(8456) & 日期 & StringTable.GfVYcw6Lte(8556) & Route8Codes(j))
                 Dim 返回网页内容 As New 返回网页源码
                 html2 = 返回网页内容.DownloadPage(url2.ToString, System.Text.Encoding.UTF8)
                 If html2 = "" And stopxc = False Then
@@ -1065,7 +1016,7 @@ Partial Public Class LotteryDataLoader
                         ElseIf 数字型 = StringTable.GfVYcw6Lte(4838) Then
                             Select Case 彩票名称
                                 Case StringTable.GfVYcw6Lte(1406), StringTable.GfVYcw6Lte(1454), StringTable.GfVYcw6Lte(1422)
-                                    数组4(i)(0) = 衍生.Substring(0, 2) & 数组4(i)(0).Insert(6, StringTable.GfVYcw6Lte(5074))
+                                    数组4(i)(0) = 日期.Substring(0, 2) & 数组4(i)(0).Insert(6, StringTable.GfVYcw6Lte(5074))
                                 Case StringTable.GfVYcw6Lte(1438)
                                     数组4(i)(0) = 数组4(i)(0).Insert(8, StringTable.GfVYcw6Lte(5074))
                             End Select
@@ -1091,28 +1042,20 @@ Partial Public Class LotteryDataLoader
             ElseIf 线路 = 9 Then
                 ' Uses 返回网页源码2. Lottery 1616 is parsed apart from the others, and only 1616
                 ' gets three-cell rows with a time.
-                Dim url1, url2 As Uri
-                Dim html1, html2, 号码 As String
+                Dim url2 As Uri
+                Dim html2 As String
                 Dim 数字型, 月 As String
-                Dim 数组, 数组5, 数组6 As String()
-                Dim 数组2(), 数组3() As String
+                Dim 数组 As String()
+                Dim 数组3() As String
                 Dim 数组4 As List(Of String())
-                Dim numofp, i, j, k As Integer
-                Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s3, s4 As String
+                Dim i, j As Integer
+                Dim lst As List(Of String)
                 Dim s2() As String
-                Dim sb As StringBuilder
-                Dim 数组0 As String() = {StringTable.GfVYcw6Lte(4812), StringTable.GfVYcw6Lte(4820)}
-                Dim 数组1() As String = 数组0
 
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
-                lst2 = New List(Of String())
                 数组4 = New List(Of String())
                 s2 = New String(2) {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
@@ -1123,7 +1066,6 @@ Partial Public Class LotteryDataLoader
                 j = Array.IndexOf(Route9Lotteries, 彩票名称)
                 url2 = New Uri(StringTable.GfVYcw6Lte(8596) & 月 & StringTable.GfVYcw6Lte(8704) & Route9Codes(j))
 
-                url1 = url2
 
 
                 html2 = 返回网页源码2(url2.ToString)
@@ -1249,23 +1191,18 @@ Partial Public Class LotteryDataLoader
                     Return 数组4.ToArray
                 End Try
             ElseIf 线路 = 10 Then
-                Dim url1, url2, html1, html2, 号码 As String
+                Dim html2 As String
                 Dim 数字型, 月 As String
-                Dim 数组2(), 数组3() As String
+                Dim 数组2() As String
                 Dim 数组4 As List(Of String())
-                Dim numofp, i, j, k, k2, k3 As Integer
-                Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s3 As String
+                Dim i, j As Integer
+                Dim lst As List(Of String)
                 Dim s2() As String
-                Dim sb As StringBuilder
 
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
                 数组4 = New List(Of String())
                 s2 = New String(2) {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
@@ -1355,23 +1292,19 @@ Partial Public Class LotteryDataLoader
                 End Try
             ElseIf 线路 = 11 Then
                 Dim url1, url2 As Uri
-                Dim html1, html2, 号码 As String
+                Dim html2 As String
                 Dim 数字型, 月, 月2, 月3 As String
                 Dim 数组4 As List(Of String())
-                Dim numofp, i, j, k, k2, k3 As Integer
-                Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s3 As String
+                Dim i, j, k2, k3 As Integer
+                Dim lst As List(Of String)
+                Dim s As String
                 Dim s2() As String
-                Dim sb As StringBuilder
                 Dim 数组() As String
                 Dim 数组3() As String
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
                 数组4 = New List(Of String())
                 s2 = New String(2) {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
@@ -1412,7 +1345,6 @@ Partial Public Class LotteryDataLoader
                 End If
                 Try
                     数组3 = Split(html2, StringTable.GfVYcw6Lte(6512))
-                    k = 0
                     k2 = 0
                     ' Finds the first section containing 9092 and uses the one after it. If
                     ' none matches, k2 stays 0 and section 0 is used. A match in the last
@@ -1508,28 +1440,19 @@ Partial Public Class LotteryDataLoader
 
                 End Try
             ElseIf 线路 = 12 Then
-                Dim url1, url2 As Uri
-                Dim html1, html2, 号码 As String
-                Dim 数字型, 月 As String
-                Dim 数组, 数组5, 数组6 As String()
-                Dim 数组2(), 数组3() As String
+                Dim url2 As Uri
+                Dim html2 As String
+                Dim 数字型 As String
+                Dim 数组 As String()
                 Dim 数组4 As List(Of String())
-                Dim numofp, i, j, k As Integer
-                Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s3 As String
+                Dim i, j, k As Integer
+                Dim lst As List(Of String)
                 Dim s2() As String
-                Dim sb As StringBuilder
-                Dim 数组0 As String() = {StringTable.GfVYcw6Lte(4812), StringTable.GfVYcw6Lte(4820)}
-                Dim 数组1() As String = 数组0
 
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
-                lst2 = New List(Of String())
                 数组4 = New List(Of String())
                 s2 = New String(2) {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
@@ -1541,7 +1464,6 @@ Partial Public Class LotteryDataLoader
 
                 ' The page number goes straight into the URL.
                 url2 = New Uri(StringTable.GfVYcw6Lte(9114) & Route12Codes(k) & StringTable.GfVYcw6Lte(9178) & 页号)
-                url1 = url2
 
 
                 Dim 返回网页内容 As New 返回网页源码
@@ -1633,27 +1555,21 @@ Partial Public Class LotteryDataLoader
 
                 End Try
             ElseIf 线路 = 13 Then
-                Dim url1, url2 As Uri
-                Dim html1, html2, 号码 As String
+                Dim url2 As Uri
+                Dim html2 As String
                 Dim 数字型, 月 As String
-                Dim 数组, 数组2, 数组3, 数组4, 数组5, 数组6 As String()
+                Dim 数组, 数组2 As String()
                 Dim 数组1 As List(Of String())
-                Dim numofp, i, j, k As Integer
+                Dim i, j, k As Integer
                 Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s2 As String
+                Dim s As String
                 Dim s3() As String
-                Dim sb As StringBuilder
-                Dim 数组0 As String() = {StringTable.GfVYcw6Lte(4812), StringTable.GfVYcw6Lte(4820)}
-                Dim 数组7() As String = 数组0
 
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
                 lst2 = New List(Of String())
                 数组1 = New List(Of String())
                 s3 = New String(2) {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
@@ -1765,25 +1681,20 @@ Partial Public Class LotteryDataLoader
                 End Try
             ElseIf 线路 = 18 Then
                 Dim url1, url2 As Uri
-                Dim html1, html2, 号码 As String
-                Dim 数字型, 衍生, 衍生_开始, 衍生_结束 As String
+                Dim html2 As String
+                Dim 数字型, 日期_开始, 日期_结束 As String
                 Dim 数组7 As String()
-                Dim 数组3(), 数组4() As String
                 Dim 数组5 As List(Of String())
-                Dim numofp, i, j, k As Integer
-                Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s2 As String
+                Dim i, j As Integer
+                Dim lst As List(Of String)
+                Dim s As String
                 Dim s3() As String
-                Dim sb As StringBuilder
                 Dim 数组6() As String
 
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
                 数组5 = New List(Of String())
                 s3 = New String(2) {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
@@ -1793,25 +1704,24 @@ Partial Public Class LotteryDataLoader
                 ' start and end strings are the same day in two formats.
                 If 彩票名称 = StringTable.GfVYcw6Lte(1364) OrElse 彩票名称 = StringTable.GfVYcw6Lte(1644) Then
                     If Format(Now, StringTable.GfVYcw6Lte(6996)) <= 首开时间(Array.IndexOf(全部彩票名称, 彩票名称)) Then
-                        衍生_开始 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(8436))
-                        衍生_结束 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(8936))
+                        日期_开始 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(8436))
+                        日期_结束 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(8936))
                     Else
-                        衍生_开始 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8436))
-                        衍生_结束 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8936))
+                        日期_开始 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8436))
+                        日期_结束 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8936))
                     End If
                 Else
-                    衍生_开始 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8436))
-                    衍生_结束 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8936))
+                    日期_开始 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8436))
+                    日期_结束 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8936))
                 End If
                 编码 = System.Text.Encoding.UTF8
                 j = Array.IndexOf(Route18Lotteries, 彩票名称)
                 url2 = New Uri(StringTable.GfVYcw6Lte(9316) & Route18Codes(j) & StringTable.GfVYcw6Lte(9374))
-                url1 = New Uri(StringTable.GfVYcw6Lte(9316) & Route18Codes(j) & StringTable.GfVYcw6Lte(442) & 衍生_开始 & StringTable.GfVYcw6Lte(6498))
+                url1 = New Uri(StringTable.GfVYcw6Lte(9316) & Route18Codes(j) & StringTable.GfVYcw6Lte(442) & 日期_开始 & StringTable.GfVYcw6Lte(6498))
                 ' Emptied so this request does not carry a value left by another source.
                 CookieHeader = ""
 
 
-                Dim 返回网页内容 As New 返回网页源码
                 html2 = FetchPageWithReferer(url2, CookieHeader, url1)
                 If html2 = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
@@ -1831,9 +1741,9 @@ Partial Public Class LotteryDataLoader
                         s = lst(i)
                         s3(0) = Split(Split(s, StringTable.GfVYcw6Lte(9400))(1), StringTable.GfVYcw6Lte(346))(0)
                         s3(2) = Split(Split(s, StringTable.GfVYcw6Lte(9410))(1), StringTable.GfVYcw6Lte(480))(0)
-                        ' The time of day gets the 衍生_结束 date in front so it can be parsed as
+                        ' The time of day gets the 日期_结束 date in front so it can be parsed as
                         ' a full time.
-                        s3(2) = 衍生_结束 & s3(2)
+                        s3(2) = 日期_结束 & s3(2)
                         s = Split(Split(s, StringTable.GfVYcw6Lte(9438))(1), StringTable.GfVYcw6Lte(5594))(0)
                         数组7 = s.Split({StringTable.GfVYcw6Lte(5068), StringTable.GfVYcw6Lte(5062)}, StringSplitOptions.RemoveEmptyEntries)
                         数组7 = FilterNumericItems(数组7)
@@ -1901,23 +1811,18 @@ Partial Public Class LotteryDataLoader
                 End Try
             ElseIf 线路 = 19 Then
                 Dim url1, url2 As Uri
-                Dim html1, html2, 号码 As String
-                Dim 数字型, 衍生 As String
-                Dim 数组, 数组5 As String()
-                Dim 数组2(), 数组3(), 数组4()() As String
-                Dim numofp, i, j, k As Integer
+                Dim html2 As String
+                Dim 数字型, 日期 As String
+                Dim 数组 As String()
+                Dim i, j As Integer
                 Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s3 As String
+                Dim s As String
                 Dim s2() As String
-                Dim sb As StringBuilder
 
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
                 lst2 = New List(Of String())
                 s2 = New String(2) {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
@@ -1926,16 +1831,16 @@ Partial Public Class LotteryDataLoader
                 j = Array.IndexOf(Route19Lotteries, 彩票名称)
 
                 If 彩票名称 = StringTable.GfVYcw6Lte(1364) AndAlso Format(Now, StringTable.GfVYcw6Lte(6996)) <= 首开时间(Array.IndexOf(全部彩票名称, 彩票名称)) Then
-                    衍生 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(8436))
+                    日期 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(8436))
                 Else
-                    衍生 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8436))
+                    日期 = Format(Now.AddDays(1 - 页号), StringTable.GfVYcw6Lte(8436))
                 End If
                 编码 = System.Text.Encoding.UTF8
 
 
                 ' Both URLs get TimestampMilliseconds so each request differs.
                 url1 = New Uri(StringTable.GfVYcw6Lte(9466) & TimestampMilliseconds())
-                url2 = New Uri(StringTable.GfVYcw6Lte(9578) & 衍生 & Route19Codes(j) & StringTable.GfVYcw6Lte(9664) & TimestampMilliseconds())
+                url2 = New Uri(StringTable.GfVYcw6Lte(9578) & 日期 & Route19Codes(j) & StringTable.GfVYcw6Lte(9664) & TimestampMilliseconds())
 
                 ' Emptied so this request does not carry a value left by another source.
                 CookieHeader = ""
@@ -1982,7 +1887,7 @@ Partial Public Class LotteryDataLoader
                         ElseIf 数字型 = StringTable.GfVYcw6Lte(4838) Then
                             Select Case 彩票名称
                                 Case StringTable.GfVYcw6Lte(1406)
-                                    lst2(i)(0) = 衍生.Substring(0, 2) & lst2(i)(0).Insert(6, StringTable.GfVYcw6Lte(5074))
+                                    lst2(i)(0) = 日期.Substring(0, 2) & lst2(i)(0).Insert(6, StringTable.GfVYcw6Lte(5074))
                                 Case StringTable.GfVYcw6Lte(1438), StringTable.GfVYcw6Lte(1686), StringTable.GfVYcw6Lte(1656), StringTable.GfVYcw6Lte(1422)
                                     lst2(i)(0) = lst2(i)(0).Insert(8, StringTable.GfVYcw6Lte(5074))
 
@@ -2029,32 +1934,25 @@ Partial Public Class LotteryDataLoader
                 End Try
             ElseIf 线路 = 20 Then
                 Dim url1, url2 As Uri
-                Dim html1, html2, 号码 As String
-                Dim t, 数字型, 月, Str0 As String
-                Dim 数组2(), 数组3() As String
+                Dim html2 As String
+                Dim 数字型, 月 As String
                 Dim 数组, 数组4 As String()
-                Dim PTjs, PTjs2, k, i As Integer
+                Dim k, j, i As Integer
                 Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s3 As String
+                Dim s As String
                 Dim s2() As String
-                Dim sb As StringBuilder
-                Dim runcho As 返回网页源码
-                Dim lj1, lj2 As String
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
                 lst2 = New List(Of String())
                 s2 = New String(2) {}
-                sb = New StringBuilder
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
                     数字型 = StringTable.GfVYcw6Lte(4828)
                 Else
                     数字型 = StringTable.GfVYcw6Lte(4838)
                 End If
-                ' PTjs2 holds the table index only until the URLs are built. It is reused
+                ' j holds the table index only until the URLs are built. It is reused
                 ' below as a loop counter.
-                PTjs2 = Array.IndexOf(Route20Lotteries, 彩票名称)
+                j = Array.IndexOf(Route20Lotteries, 彩票名称)
 
                 If 彩票名称 = StringTable.GfVYcw6Lte(1364) AndAlso Format(Now, StringTable.GfVYcw6Lte(6996)) <= 首开时间(Array.IndexOf(全部彩票名称, 彩票名称)) Then
                     月 = Format(Now.AddDays(-页号), StringTable.GfVYcw6Lte(5798))
@@ -2065,8 +1963,8 @@ Partial Public Class LotteryDataLoader
 
                 编码 = System.Text.Encoding.UTF8
 
-                url1 = New Uri(StringTable.GfVYcw6Lte(9786) & Route20Codes(PTjs2))
-                url2 = New Uri(StringTable.GfVYcw6Lte(9786) & Route20Codes(PTjs2) & StringTable.GfVYcw6Lte(5782) & 月 & StringTable.GfVYcw6Lte(9880))
+                url1 = New Uri(StringTable.GfVYcw6Lte(9786) & Route20Codes(j))
+                url2 = New Uri(StringTable.GfVYcw6Lte(9786) & Route20Codes(j) & StringTable.GfVYcw6Lte(5782) & 月 & StringTable.GfVYcw6Lte(9880))
                 CookieHeader = ""
 
 
@@ -2086,8 +1984,8 @@ Partial Public Class LotteryDataLoader
                     lst = Split(html2, StringTable.GfVYcw6Lte(5036)).ToList
                     ' Starts at 1, because the text before the first 5036 marker does not hold
                     ' a row.
-                    For PTjs = 1 To lst.Count - 1
-                        s = lst(PTjs)
+                    For k = 1 To lst.Count - 1
+                        s = lst(k)
                         数组 = s.Split({StringTable.GfVYcw6Lte(5068), StringTable.GfVYcw6Lte(5062)}, StringSplitOptions.RemoveEmptyEntries)
                         数组 = FilterNumericItems(数组)
                         ' Numeric token 0 is the issue and the rest are numbers, already
@@ -2125,9 +2023,9 @@ Partial Public Class LotteryDataLoader
                             End Select
 
                             数组4 = lst2(i)(1).Split(",")
-                            ' PTjs2 no longer holds the table index here.
-                            For PTjs2 = 0 To 数组4.Length - 1
-                                数组4(PTjs2) = Format(CInt(数组4(PTjs2)), StringTable.GfVYcw6Lte(8428))
+                            ' j no longer holds the table index here.
+                            For j = 0 To 数组4.Length - 1
+                                数组4(j) = Format(CInt(数组4(j)), StringTable.GfVYcw6Lte(8428))
                             Next
                             lst2(i)(1) = Join(数组4, StringTable.GfVYcw6Lte(480))
                         End If
@@ -2165,26 +2063,17 @@ Partial Public Class LotteryDataLoader
                 End Try
             ElseIf 线路 = 22 Then
                 Dim url1, url2 As Uri
-                Dim html1, html2, Str0, 月, 数字型 As String
-                Dim numofp, i, j, PTjs As Integer
-                Dim lst As List(Of String), lst2 As List(Of String())
-                Dim lst3 As List(Of String)
-                Dim s, s3 As String
+                Dim html2, 月, 数字型 As String
+                Dim i, j, k As Integer
+                Dim lst As List(Of String)
+                Dim s As String
                 Dim s2() As String
-                Dim sb As StringBuilder
                 Dim 数组4() As String
                 Dim 数组5 As List(Of String())
-                Dim runcho As 返回网页源码
-                Dim td As String() = {StringTable.GfVYcw6Lte(4812), StringTable.GfVYcw6Lte(4820)}
-                Dim tds() As String = td
-                Dim lj1, lj2 As String
-                html1 = ""
                 html2 = ""
                 lst = New List(Of String)
-                lst2 = New List(Of String())
                 数组5 = New List(Of String())
                 s2 = New String(2) {}
-                sb = New StringBuilder
 
 
                 If 数字型属性(Array.IndexOf(全部彩票名称, 彩票名称)) = True Then
@@ -2240,36 +2129,36 @@ Partial Public Class LotteryDataLoader
                     数组5.Reverse()
                     ' 数组5 is already reversed from page order and is returned that way. The
                     ' update time below uses its last row, which is the page's first row.
-                    For PTjs = 数组5.Count - 1 To 0 Step -1
+                    For k = 数组5.Count - 1 To 0 Step -1
 
 
                         If 数字型 = StringTable.GfVYcw6Lte(4828) Then
                             Select Case 彩票名称
                                 Case StringTable.GfVYcw6Lte(1322), StringTable.GfVYcw6Lte(1350)
-                                    数组5(PTjs)(0) = 数组5(PTjs)(0).Insert(8, StringTable.GfVYcw6Lte(442))
+                                    数组5(k)(0) = 数组5(k)(0).Insert(8, StringTable.GfVYcw6Lte(442))
                                 Case StringTable.GfVYcw6Lte(1364)
-                                    数组5(PTjs)(0) = 数组5(PTjs)(0).Insert(8, StringTable.GfVYcw6Lte(5074))
+                                    数组5(k)(0) = 数组5(k)(0).Insert(8, StringTable.GfVYcw6Lte(5074))
 
                             End Select
 
-                            数组5(PTjs)(1) = 数组5(PTjs)(1).Replace(StringTable.GfVYcw6Lte(436), "")
+                            数组5(k)(1) = 数组5(k)(1).Replace(StringTable.GfVYcw6Lte(436), "")
                         ElseIf 数字型 = StringTable.GfVYcw6Lte(4838) Then
                             Select Case 彩票名称
                                 ' Lottery 1422 gets the 3482 prefix in front and the separator
                                 ' after the sixth character.
                                 Case StringTable.GfVYcw6Lte(1422)
-                                    数组5(PTjs)(0) = StringTable.GfVYcw6Lte(3482) & 数组5(PTjs)(0).Insert(6, StringTable.GfVYcw6Lte(5074))
+                                    数组5(k)(0) = StringTable.GfVYcw6Lte(3482) & 数组5(k)(0).Insert(6, StringTable.GfVYcw6Lte(5074))
 
                             End Select
 
-                            数组4 = 数组5(PTjs)(1).Split(",")
+                            数组4 = 数组5(k)(1).Split(",")
                             For j = 0 To 数组4.Length - 1
                                 数组4(j) = Format(CInt(数组4(j)), StringTable.GfVYcw6Lte(8428))
                             Next
-                            数组5(PTjs)(1) = Join(数组4, StringTable.GfVYcw6Lte(480))
+                            数组5(k)(1) = Join(数组4, StringTable.GfVYcw6Lte(480))
                         End If
-                        If 数组5(PTjs)(1) = "" Then
-                            数组5.RemoveAt(PTjs)
+                        If 数组5(k)(1) = "" Then
+                            数组5.RemoveAt(k)
                         End If
                     Next
 
