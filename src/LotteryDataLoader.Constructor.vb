@@ -120,9 +120,9 @@ Partial Public Class LotteryDataLoader
         If IsProbing = True Then
             禁止换线路 = False
         End If
-        ' When a request is already counted, construction stops here. All tables and lists above
-        ' have been rebuilt, but neither thread starts. This method only ever raises the count,
-        ' never lowers it.
+        ' When an earlier loader has already started the threads, construction stops here. All
+        ' tables and lists above have been rebuilt, but neither thread starts. This method only
+        ' ever raises the count, never lowers it.
         If ThreadStartCount > 0 Then
             Exit Sub
         End If

@@ -31,7 +31,8 @@ Partial Public Class LotteryDataLoader
     Private ResultTimes() As Date
     Private VersionThread, TrackingThread As Thread
     ''' <summary>
-    ''' Shared, so the count covers every loader instance, not only this one.
+    ''' How many loaders have started the background threads. Shared, so the count covers every
+    ''' loader instance, not only this one.
     ''' </summary>
     Private Shared ThreadStartCount As Integer
     Private ProbeRoutes As List(Of Integer)
