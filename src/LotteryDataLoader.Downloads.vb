@@ -289,7 +289,7 @@ label_20:
         Dim for_I As Integer
         Dim arrData() As String = {}
         Dim lst_Data As New List(Of String())
-        Dim str日期 As String, inrOrder As Integer, intInputted As Integer
+        Dim str日期 As String, intOrder As Integer, intInputted As Integer
         Dim lstTemp As New List(Of String())
 
         ' Low-frequency lotteries bypass paging entirely.
@@ -344,8 +344,8 @@ label_End:
                             str日期 = lst_Data(for_I)(0).Split("-")(0)
                         End If
                         If intInputted = 天数 Then
-                            For inrOrder = for_I To 0 Step -1
-                                lst_Data.RemoveAt(inrOrder)
+                            For intOrder = for_I To 0 Step -1
+                                lst_Data.RemoveAt(intOrder)
                             Next
                             Exit For
                         End If

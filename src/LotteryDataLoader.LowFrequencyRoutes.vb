@@ -10,44 +10,43 @@ Partial Public Class LotteryDataLoader
         Dim 彩票数据 As New List(Of String)
         Dim 号码行 As New List(Of String)
         Dim 开奖行 As New List(Of String)
-        Dim 返回的双色球数据 As New List(Of String())
+        Dim 返回的彩票数据 As New List(Of String())
 
-        Dim 彩票号码 As New StringBuilder
         ' Records issue numbers already returned on the second line.
         Dim 字典 As New Dictionary(Of String, Integer)
 
-        Dim 双色球网址 As String = Nothing
+        Dim 彩票网址 As String = Nothing
 
         Dim 返回源码 As New 返回网页源码
         ' Only 0 selects the first line. Any other value takes the second.
         If 低频线路 = 0 Then
 
             If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1296) Then
-                双色球网址 = StringResources.StringTable.GfVYcw6Lte(10692)
+                彩票网址 = StringResources.StringTable.GfVYcw6Lte(10692)
             End If
 
             If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1308) Then
-                双色球网址 = StringResources.StringTable.GfVYcw6Lte(10764)
+                彩票网址 = StringResources.StringTable.GfVYcw6Lte(10764)
             End If
 
             If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1470) Then
-                双色球网址 = StringResources.StringTable.GfVYcw6Lte(10836)
+                彩票网址 = StringResources.StringTable.GfVYcw6Lte(10836)
             End If
 
             If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1504) Then
-                双色球网址 = StringResources.StringTable.GfVYcw6Lte(10908)
+                彩票网址 = StringResources.StringTable.GfVYcw6Lte(10908)
             End If
 
             If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1484) Then
-                双色球网址 = StringResources.StringTable.GfVYcw6Lte(10982)
+                彩票网址 = StringResources.StringTable.GfVYcw6Lte(10982)
             End If
 
             If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1494) Then
-                双色球网址 = StringResources.StringTable.GfVYcw6Lte(11056)
+                彩票网址 = StringResources.StringTable.GfVYcw6Lte(11056)
             End If
             ' The download sits outside the Try, so a failure here reaches the caller instead of
             ' being swallowed.
-            Dim 源码 As String = 返回源码.DownloadPage(双色球网址, System.Text.Encoding.UTF8)
+            Dim 源码 As String = 返回源码.DownloadPage(彩票网址, System.Text.Encoding.UTF8)
             ' Any parse error stops the remaining rows. Rows added before it are still returned at
             ' the end.
             Try
@@ -69,9 +68,9 @@ Partial Public Class LotteryDataLoader
                         For cd = 5 To 7
                             开奖行.Add(数组(cd))
                         Next
-                        返回的双色球数据.Add({数组(0), Join(号码行.ToArray, ""), Join(开奖行.ToArray, "")})
+                        返回的彩票数据.Add({数组(0), Join(号码行.ToArray, ""), Join(开奖行.ToArray, "")})
                     Next
-                    Return 返回的双色球数据
+                    Return 返回的彩票数据
                 End If
                 If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1308) Then
                     彩票数据 = 源码.Split(New String() {StringResources.StringTable.GfVYcw6Lte(6056), StringResources.StringTable.GfVYcw6Lte(6556)}, StringSplitOptions.RemoveEmptyEntries).ToList
@@ -83,9 +82,9 @@ Partial Public Class LotteryDataLoader
                         For c = 2 To 4
                             号码行.Add(数组(c))
                         Next
-                        返回的双色球数据.Add({数组(0), Join(号码行.ToArray, "")})
+                        返回的彩票数据.Add({数组(0), Join(号码行.ToArray, "")})
                     Next
-                    Return 返回的双色球数据
+                    Return 返回的彩票数据
                 End If
                 If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1470) Then
                     彩票数据 = 源码.Split(New String() {StringResources.StringTable.GfVYcw6Lte(6056), StringResources.StringTable.GfVYcw6Lte(6556)}, StringSplitOptions.RemoveEmptyEntries).ToList
@@ -96,9 +95,9 @@ Partial Public Class LotteryDataLoader
                         For c = 2 To 6
                             号码行.Add(数组(c))
                         Next
-                        返回的双色球数据.Add({数组(0), Join(号码行.ToArray, "")})
+                        返回的彩票数据.Add({数组(0), Join(号码行.ToArray, "")})
                     Next
-                    Return 返回的双色球数据
+                    Return 返回的彩票数据
                 End If
                 If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1504) Then
                     彩票数据 = 源码.Split(New String() {StringResources.StringTable.GfVYcw6Lte(6056), StringResources.StringTable.GfVYcw6Lte(6556)}, StringSplitOptions.RemoveEmptyEntries).ToList
@@ -112,9 +111,9 @@ Partial Public Class LotteryDataLoader
                         For c = 2 To 8
                             号码行.Add(数组(c))
                         Next
-                        返回的双色球数据.Add({数组(0), Join(号码行.ToArray, StringResources.StringTable.GfVYcw6Lte(480))})
+                        返回的彩票数据.Add({数组(0), Join(号码行.ToArray, StringResources.StringTable.GfVYcw6Lte(480))})
                     Next
-                    Return 返回的双色球数据
+                    Return 返回的彩票数据
                 End If
                 If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1484) Then
                     彩票数据 = 源码.Split(New String() {StringResources.StringTable.GfVYcw6Lte(6056), StringResources.StringTable.GfVYcw6Lte(6556)}, StringSplitOptions.RemoveEmptyEntries).ToList
@@ -126,9 +125,9 @@ Partial Public Class LotteryDataLoader
                         For c = 2 To 8
                             号码行.Add(数组(c))
                         Next
-                        返回的双色球数据.Add({数组(0), Join(号码行.ToArray, "")})
+                        返回的彩票数据.Add({数组(0), Join(号码行.ToArray, "")})
                     Next
-                    Return 返回的双色球数据
+                    Return 返回的彩票数据
                 End If
                 ' This branch has no Return of its own and reaches the final Return with the same
                 ' list.
@@ -141,7 +140,7 @@ Partial Public Class LotteryDataLoader
                         For c = 2 To 8
                             号码行.Add(数组(c))
                         Next
-                        返回的双色球数据.Add({数组(0), Join(号码行.ToArray, StringResources.StringTable.GfVYcw6Lte(480))})
+                        返回的彩票数据.Add({数组(0), Join(号码行.ToArray, StringResources.StringTable.GfVYcw6Lte(480))})
                     Next
                 End If
 
@@ -151,18 +150,18 @@ Partial Public Class LotteryDataLoader
 
         Else
             If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1296) Then
-                双色球网址 = StringResources.StringTable.GfVYcw6Lte(11130)
+                彩票网址 = StringResources.StringTable.GfVYcw6Lte(11130)
             End If
 
             If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1308) Then
-                双色球网址 = StringResources.StringTable.GfVYcw6Lte(11210)
+                彩票网址 = StringResources.StringTable.GfVYcw6Lte(11210)
             End If
 
             If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1470) Then
-                双色球网址 = StringResources.StringTable.GfVYcw6Lte(11210)
+                彩票网址 = StringResources.StringTable.GfVYcw6Lte(11210)
             End If
 
-            Dim 源码 As String = 返回源码.DownloadPage(双色球网址, System.Text.Encoding.UTF8)
+            Dim 源码 As String = 返回源码.DownloadPage(彩票网址, System.Text.Encoding.UTF8)
             Try
                 If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1296) Then
                     彩票数据 = 源码.Split(New String() {StringResources.StringTable.GfVYcw6Lte(6056), StringResources.StringTable.GfVYcw6Lte(6556)}, StringSplitOptions.RemoveEmptyEntries).ToList
@@ -172,10 +171,10 @@ Partial Public Class LotteryDataLoader
                         ' kept. A chunk with no fields makes 数组(0) throw and ends parsing.
                         If Not 字典.ContainsKey(数组(0)) Then
                             字典.Add(数组(0), 0)
-                            返回的双色球数据.Add({数组(0), 数组(1)})
+                            返回的彩票数据.Add({数组(0), 数组(1)})
                         End If
                     Next
-                    Return 返回的双色球数据
+                    Return 返回的彩票数据
                 End If
                 If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1308) Then
                     彩票数据 = 源码.Split(New String() {StringResources.StringTable.GfVYcw6Lte(6056), StringResources.StringTable.GfVYcw6Lte(6556)}, StringSplitOptions.RemoveEmptyEntries).ToList
@@ -183,10 +182,10 @@ Partial Public Class LotteryDataLoader
                         Dim 数组 As String() = 彩票数据(u).Split(New String() {StringResources.StringTable.GfVYcw6Lte(9310)}, StringSplitOptions.RemoveEmptyEntries)
                         If Not 字典.ContainsKey(数组(0)) Then
                             字典.Add(数组(0), 0)
-                            返回的双色球数据.Add({数组(0), 数组(1).Substring(0, 3)})
+                            返回的彩票数据.Add({数组(0), 数组(1).Substring(0, 3)})
                         End If
                     Next
-                    Return 返回的双色球数据
+                    Return 返回的彩票数据
                 End If
                 If 彩票名称 = StringResources.StringTable.GfVYcw6Lte(1470) Then
                     彩票数据 = 源码.Split(New String() {StringResources.StringTable.GfVYcw6Lte(6056), StringResources.StringTable.GfVYcw6Lte(6556)}, StringSplitOptions.RemoveEmptyEntries).ToList
@@ -194,7 +193,7 @@ Partial Public Class LotteryDataLoader
                         Dim 数组 As String() = 彩票数据(u).Split(New String() {StringResources.StringTable.GfVYcw6Lte(9310)}, StringSplitOptions.RemoveEmptyEntries)
                         If Not 字典.ContainsKey(数组(0)) Then
                             字典.Add(数组(0), 0)
-                            返回的双色球数据.Add({数组(0), 数组(1)})
+                            返回的彩票数据.Add({数组(0), 数组(1)})
                         End If
                     Next
                 End If
@@ -203,7 +202,7 @@ Partial Public Class LotteryDataLoader
 
             End Try
         End If
-        Return 返回的双色球数据
+        Return 返回的彩票数据
     End Function
 
 End Class
