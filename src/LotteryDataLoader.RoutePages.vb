@@ -1066,8 +1066,6 @@ Partial Public Class LotteryDataLoader
                 j = Array.IndexOf(Route9Lotteries, 彩票名称)
                 url2 = New Uri(StringTable.GfVYcw6Lte(8596) & 月 & StringTable.GfVYcw6Lte(8704) & Route9Codes(j))
 
-
-
                 html2 = 返回网页源码2(url2.ToString)
                 If html2 = "" And stopxc = False Then
                     失败次数 = 失败次数 + 1
